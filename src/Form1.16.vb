@@ -106,15 +106,15 @@ Partial Public Class Form1
 
                     ' The last digit of the identifier selects the payload: 0 is surface only, 1
                     ' adds animation frames, 2 adds frames with cutting forces.
-                    If (Right(plfall_Dateikennung, 1) = "1") Or
-                        (Right(plfall_Dateikennung, 1) = "2") Then
+                    If (Strings.Right(plfall_Dateikennung, 1) = "1") Or
+                        (Strings.Right(plfall_Dateikennung, 1) = "2") Then
                         plfsrf_isAnimation = True
                     Else
                         plfsrf_isAnimation = False
                     End If
 
                     plfsrf_isForces = False
-                    If Right(plfall_Dateikennung, 1) = "2" Then
+                    If Strings.Right(plfall_Dateikennung, 1) = "2" Then
                         plfsrf_isForces = True
                     End If
 

@@ -1,6 +1,5 @@
 Imports System.Environment
 Imports devDept.Eyeshot
-Imports devDept.Eyeshot.Entities
 Imports devDept.Geometry
 Imports devDept.Graphics
 Imports System.Windows.Forms
@@ -48,13 +47,13 @@ Partial Public Class Form1
         bDataGridsGetFilled = False
     End Sub
 
-    Private Sub Form1_LocationChanged(sender As Object, e As EventArgs)
+    Private Sub Form1_LocationChanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
 
         FormPosition_geaendert()
 
     End Sub
 
-    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
 
         FormGroesse_geaendert()
 

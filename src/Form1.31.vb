@@ -249,7 +249,7 @@ Partial Public Class Form1
                 If sInfo = "renlania GmbH plfmod V2013.2.1.0.0.0" Then
                 Else
                     Dim msgText As String
-                    If Form1.plfall_iLanguage = eLanguage.Deutsch Then
+                    If plfall_iLanguage = eLanguage.Deutsch Then
                         msgText = sfile & vbCrLf & "ist keine gültige *.plfmod-Datei"
                     Else
                         msgText = sfile & vbCrLf & "is not a valid *.plfmod-file"

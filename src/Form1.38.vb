@@ -1,5 +1,4 @@
 Option Explicit On
-Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Management
 
 Imports devDept.Graphics

@@ -265,7 +265,7 @@ Partial Public Class Form1
         plfsrf_VBOForcePoints_Ende3 = plfsrf_VBOForcePoints.Count
     End Sub
 
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' Only a user close during an active action mode is cancelled. Closes for other reasons,
         ' such as a Windows shutdown, always go through.

@@ -6,7 +6,6 @@ Imports devDept.Eyeshot
 Imports devDept.Eyeshot.Entities
 Imports devDept.Graphics
 Imports devDept.Geometry
-Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Globalization
 Imports System.Drawing.Imaging
 Partial Public Class Form1
@@ -53,9 +52,10 @@ Partial Public Class Form1
         Next
     End Sub
 #Region "Start und Grundeinstellungen"
-    Private Sub Form1_Load(sender As Object, e As EventArgs)
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Grundeinstellungen werden geladen und ausgeführt
         Read_MySettings()
+        plfall_Progressbar = VP.myProgr
         plfall_SetBackgroundAndStyle(False)
         If plfall_bRotateViewportCenter Then
             VP.Rotate.RotationCenter = rotationCenterType.ViewportCenter

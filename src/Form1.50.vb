@@ -303,7 +303,7 @@ Partial Public Class Form1
 
         ' BinaryReader.ReadString reads a length-prefixed string in this encoding, so the header
         ' only compares equal when the writer used the same encoding.
-        Dim T_encode As Text.Encoding = Text.Encoding.UTF7
+        Dim T_encode As System.Text.Encoding = System.Text.Encoding.UTF7
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''
         Dim br As New BinaryReader(File.Open(sfile, FileMode.Open, FileAccess.Read), T_encode)
         Try
@@ -362,7 +362,7 @@ Partial Public Class Form1
 
         If File.Exists(sfile) = False Then Exit Sub
 
-        Dim T_encode As Text.Encoding = Text.Encoding.UTF7
+        Dim T_encode As System.Text.Encoding = System.Text.Encoding.UTF7
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''
         Dim br As New BinaryReader(File.Open(sfile, FileMode.Open, FileAccess.Read), T_encode)
         Try
@@ -413,7 +413,7 @@ Partial Public Class Form1
         End Try
 
     End Sub
-    Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 
         If e.KeyCode = Keys.F12 Then
             view_bRotationIsRunning = Not view_bRotationIsRunning

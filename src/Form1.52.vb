@@ -153,7 +153,7 @@ Partial Public Class Form1
         VP.Invalidate()
     End Sub
 
-    Private Sub Form1_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If plfall_iDisplayMode = eDisplaymode.plftmp Then
             If plfall_FileName <> "" Then
                 ' Contains matches ".plftmp" anywhere in the name. Cross temperatures are set

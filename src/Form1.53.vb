@@ -413,7 +413,7 @@ Partial Public Class Form1
         renlania_TimerTick()
     End Sub
 
-    Private Sub Form1_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub Form1_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.I AndAlso e.Control = True Then
             Form_Info.ShowDialog(Me)
             Form_Info.BringToFront()

@@ -61,7 +61,7 @@ Partial Public Class Form1
     ''' This field has the same name as the enclosing namespace. Inside the class the name resolves
     ''' to this String first, so code here that means the namespace has to qualify it.
     ''' </summary>
-    Protected Friend synoBex As String
+    Protected Friend synoBex As String = "synoBex"
     Protected Friend StatusText As String
 
 
@@ -157,11 +157,11 @@ Partial Public Class Form1
     ''' </summary>
     Const plfsim_ToleranzVertexEbene As Double = 0.1
 
-    Protected Friend renlania_Orange As Color
-    Protected Friend synoBex_TopColor_Dark As Color
-    Protected Friend synoBex_BottomColor_Dark As Color
-    Protected Friend synoBex_TopColor_Light As Color
-    Protected Friend synoBex_BottomColor_Light As Color
+    Protected Friend renlania_Orange As Color = Color.FromArgb(255, 153, 0)
+    Protected Friend synoBex_TopColor_Dark As Color = Color.FromArgb(80, 80, 80)
+    Protected Friend synoBex_BottomColor_Dark As Color = Color.FromArgb(30, 30, 30)
+    Protected Friend synoBex_TopColor_Light As Color = Color.FromArgb(227, 229, 232)
+    Protected Friend synoBex_BottomColor_Light As Color = Color.White
 
     Protected Friend bDataGridsGetFilled As Boolean
     Protected Friend iGroupsHeight As Integer
@@ -174,7 +174,7 @@ Partial Public Class Form1
     Protected Friend plfall_Progressbar As MyProgressBar
 
     'Für die Überprüfung der vorhandenen Grafikkarten
-    Protected Friend plfall_lGPUs As List(Of String)
+    Protected Friend plfall_lGPUs As New List(Of String)
     Protected Friend plfall_DiscreteGraphics As String
     Protected Friend plfall_bCheckDiscreteGPU As Boolean
 
@@ -186,8 +186,8 @@ Partial Public Class Form1
     Protected Friend plfsrf_bFirstOpen As Boolean
     Protected Friend plftmp_bFirstOpen As Boolean
 
-    Protected Friend plftemp_Font As System.Drawing.Font
-    Protected Friend plftemp_iMaxNumberOfSensors As Integer
+    Protected Friend plftemp_Font As New System.Drawing.Font("Tahoma", 8.25)
+    Protected Friend plftemp_iMaxNumberOfSensors As Integer = 24
     ''' <summary>
     ''' DateTime fields default to DateTime.MinValue until they are set.
     ''' </summary>
@@ -202,18 +202,18 @@ Partial Public Class Form1
     ''' These are three separate Byte arrays, one per channel, each entry 0 to 255. Nothing in the
     ''' declarations keeps their lengths equal.
     ''' </summary>
-    Protected Friend plftemp_LegendColorsR() As Byte
-    Protected Friend plftemp_LegendColorsG() As Byte
-    Protected Friend plftemp_LegendColorsB() As Byte
+    Protected Friend plftemp_LegendColorsR(255) As Byte
+    Protected Friend plftemp_LegendColorsG(255) As Byte
+    Protected Friend plftemp_LegendColorsB(255) As Byte
 
     ''' <summary>
     ''' These are separate per-channel Byte arrays (0 to 255 each), and their lengths are not tied
     ''' to one another.
     ''' </summary>
-    Protected Friend plftemp_TempColorsR() As Byte
-    Protected Friend plftemp_TempColorsG() As Byte
-    Protected Friend plftemp_TempColorsB() As Byte
-    Protected Friend plftemp_TempColorsSteps As List(Of Integer)
+    Protected Friend plftemp_TempColorsR(255) As Byte
+    Protected Friend plftemp_TempColorsG(255) As Byte
+    Protected Friend plftemp_TempColorsB(255) As Byte
+    Protected Friend plftemp_TempColorsSteps As New List(Of Integer)
 
     Protected Friend plftemp_bSTLModelIsImported As Boolean
     ''' <summary>
@@ -229,18 +229,18 @@ Partial Public Class Form1
     Protected Friend plftemp_LastMouseUpdateTime As DateTime
     Protected Friend plftemp_STLData() As Byte
     Protected Friend plftemp_dSphereRadius As Double
-    Protected Friend plftemp_iSphereSlices As Integer
+    Protected Friend plftemp_iSphereSlices As Integer = 16
     ''' <summary>
     ''' A Byte holds only 0 to 255. With VB's default integer overflow checks, converting a larger
     ''' value, for example CByte(256), throws OverflowException.
     ''' </summary>
     Protected Friend plftemp_Transparency As Byte
-    Protected Friend plftemp_SphereColor As Color
+    Protected Friend plftemp_SphereColor As Color = Color.White
     Protected Friend plftemp_dAddSeconds As Double
     Protected Friend plftemp_bVertexSelection As Boolean
     Protected Friend plftemp_SelectedLabel As Integer
     Protected Friend plftemp_bShowEdges As Boolean
-    Protected Friend plftemp_iSensorNumber As Integer
+    Protected Friend plftemp_iSensorNumber As Integer = 1
     Protected Friend plftemp_dTimeStep As Double
 
     ''' <summary>
@@ -272,9 +272,9 @@ Partial Public Class Form1
     Protected Friend plftemp_Temperature023 As eAllAndDownsampleData
     Protected Friend plftemp_Temperature024 As eAllAndDownsampleData
 
-    Protected Friend plftemp_Colors() As Color
-    Protected Friend plftemp_lSensors As List(Of eSensor)
-    Protected Friend plftemp_CurrentTemperatures() As Double
+    Protected Friend plftemp_Colors(23) As Color
+    Protected Friend plftemp_lSensors As New List(Of eSensor)
+    Protected Friend plftemp_CurrentTemperatures(23) As Double
     Private Const plftda_Graustufe As Integer = 220
 
     Protected Friend plftda_iNumberofLineSegments As Integer
@@ -288,7 +288,7 @@ Partial Public Class Form1
     Protected Friend plftda_Lines() As Single
     Protected Friend plftda_LineColors() As Byte 'Linienfarben
     Protected Friend plftda_DisplacementPoints() As Single
-    Private plftda_vboLines As plftda_VBOSegmentLines
+    Private plftda_vboLines As New plftda_VBOSegmentLines
 
     Protected Friend plftda_bShowFaces As Boolean
     Protected Friend plftda_bLineTrail As Boolean
@@ -303,11 +303,11 @@ Partial Public Class Form1
     ''' <summary>
     ''' Each entry is a Byte, limited to 0 to 255.
     ''' </summary>
-    Protected Friend plftda_arrVerschiebedaten_Original As List(Of Byte)
+    Protected Friend plftda_arrVerschiebedaten_Original As New List(Of Byte)
     ''' <summary>
     ''' UShort holds 0 to 65535 and cannot take negative values.
     ''' </summary>
-    Protected Friend plftda_arrMesspunktverlagerungen_Original As List(Of UShort)
+    Protected Friend plftda_arrMesspunktverlagerungen_Original As New List(Of UShort)
     Protected Friend plftda_HighlightMeasurementPoint As Boolean
     Protected Friend plftda_dSchwingungsamplitude As Double
 
@@ -326,7 +326,7 @@ Partial Public Class Form1
     Protected Friend plfall_AntiAliasing As Boolean
     Protected Friend plfall_sModelFile As String
     Protected Friend plfall_iProjection As eProjection
-    Protected Friend plfall_CycleTime As Integer
+    Protected Friend plfall_CycleTime As Integer = 2000
     Protected Friend plfall_OrientationMode As Integer
     Protected Friend plfall_FileName As String
     Protected Friend plfall_StandardView_ZoomOut_Perspective As Integer
@@ -405,7 +405,7 @@ Partial Public Class Form1
     Protected Friend plfall_MouseMoveStartzeit As DateTime
 
     Protected Friend plfsim_ActionMode As eActionMode
-    Protected Friend plfsim_iSlices As Integer
+    Protected Friend plfsim_iSlices As Integer = 16
     ''' <summary>
     ''' This is an array of lists. The array is Nothing until sized, and after ReDim every slot is
     ''' still Nothing until a New List is stored in it.
@@ -430,7 +430,7 @@ Partial Public Class Form1
     Protected Friend plfsim_FEColors As Boolean
     Protected Friend plfsim_bPartColorsAreSet As Boolean
     Protected Friend plfsim_bTextureCoordsAreSet As Boolean
-    Protected Friend plfsim_iLineThickness As Integer
+    Protected Friend plfsim_iLineThickness As Integer = 1
 
     Protected Friend plfsim_BoundingBox_min As Point3D
     Protected Friend plfsim_BoundingBox_max As Point3D
@@ -465,8 +465,8 @@ Partial Public Class Form1
     ''' List fields are Nothing until a New List is assigned, and calling Add before that throws
     ''' NullReferenceException.
     ''' </summary>
-    Protected Friend plfsim_SelfWeightLoadCase As List(Of struc_SelfWeightLoadCase)
-    Protected Friend plfsim_SelfWeightMoveParts As List(Of Boolean)
+    Protected Friend plfsim_SelfWeightLoadCase As New List(Of struc_SelfWeightLoadCase)
+    Protected Friend plfsim_SelfWeightMoveParts As New List(Of Boolean)
     Protected Friend plfsim_iSelfWeightFrameNumber As Integer
     Protected Friend plfsim_iSelfWeightInterpolationNumber As Integer
     Protected Friend plfsim_iSelfWeightFrameDirection As Integer
@@ -489,24 +489,24 @@ Partial Public Class Form1
     ''' <summary>
     ''' These lists start as Nothing and need a New List before IDs can be added.
     ''' </summary>
-    Protected Friend plfsim_arrDeleteLines_IDs As List(Of Integer)
-    Protected Friend plfsim_arrDeleteElements_IDs As List(Of Integer)
-    Protected Friend plfsim_arrSwitchElements_IDs As List(Of Integer)
+    Protected Friend plfsim_arrDeleteLines_IDs As New List(Of Integer)
+    Protected Friend plfsim_arrDeleteElements_IDs As New List(Of Integer)
+    Protected Friend plfsim_arrSwitchElements_IDs As New List(Of Integer)
 
     ''' <summary>
     ''' These are separate per-channel Byte arrays (0 to 255 each), and their lengths are not tied
     ''' to one another.
     ''' </summary>
-    Protected Friend plfsim_FarbskalaR() As Byte
-    Protected Friend plfsim_FarbskalaG() As Byte
-    Protected Friend plfsim_FarbskalaB() As Byte
-    Private plfsim_vboMesh As VBOMesh
-    Private plfsim_vboMeshLines As VBOSIMLines
-    Private plfsim_vboMeshUndeformedLines As VBOSIMUndeformedLines
+    Protected Friend plfsim_FarbskalaR(255) As Byte
+    Protected Friend plfsim_FarbskalaG(255) As Byte
+    Protected Friend plfsim_FarbskalaB(255) As Byte
+    Private plfsim_vboMesh As New VBOMesh
+    Private plfsim_vboMeshLines As New VBOSIMLines
+    Private plfsim_vboMeshUndeformedLines As New VBOSIMUndeformedLines
 
     Protected Friend plfsim_FindScreenshotArea As Boolean  'Flag, ob der Bereich für Screenshot angezeigt werden soll
-    Protected Friend plfsim_arrAddNodes As List(Of Integer)
-    Protected Friend plfsim_arrManuelleLinien As List(Of plfsim_ManuelleLinie)  'Für "AddLines" und "DeleteLines"
+    Protected Friend plfsim_arrAddNodes As New List(Of Integer)
+    Protected Friend plfsim_arrManuelleLinien As New List(Of plfsim_ManuelleLinie)  'Für "AddLines" und "DeleteLines"
 
     ''' <summary>
     ''' These backups are separate from plfsim_sngAmplification and plfsim_sngAmplification_old, and
@@ -527,13 +527,13 @@ Partial Public Class Form1
     Protected Friend plfsim_AcceptChanges As Boolean
     Protected Friend plfsim_bShowStress As Boolean
 
-    Protected Friend plfsim_arrEdgeBeams As List(Of Integer)  'Liste der Edges, die eine Linie darzustellen beginnen
-    Protected Friend plfsim_arrEdgeBeams_Groups As List(Of Integer)  'Liste der Edges, die eine Linie darzustellen beginnen
+    Protected Friend plfsim_arrEdgeBeams As New List(Of Integer)  'Liste der Edges, die eine Linie darzustellen beginnen
+    Protected Friend plfsim_arrEdgeBeams_Groups As New List(Of Integer)  'Liste der Edges, die eine Linie darzustellen beginnen
     Protected Friend iplfsim_VBOVerticesCount_WithoutBeams As Integer
     Protected Friend plfsim_bSelfWeightWithRotation As Boolean
 
-    Protected Friend plfsim_arrResultOrder As List(Of Integer)
-    Protected Friend plfsim_arrMoveVertices As List(Of Integer)
+    Protected Friend plfsim_arrResultOrder As New List(Of Integer)
+    Protected Friend plfsim_arrMoveVertices As New List(Of Integer)
 
     Protected Friend plfsim_iMeasureDistance_HighlightedID As Integer  'Für die Ermittlung der zu bemessenden Punkte
     Protected Friend plfsim_iMeasureDistance_Point1ID As Integer
@@ -560,7 +560,7 @@ Partial Public Class Form1
     Protected Friend Const plfsrf_Punktgroesse As Integer = 10
     Protected Friend Const plfsrf_Linienstaerke As Integer = 2
 
-    Private plfsrf_VBO As SRFMesh
+    Private plfsrf_VBO As New SRFMesh
 
     Protected Friend plfsrf_FlattenedRadiusFactor As Double   'Berechnung über mit durchmesser/ZuletzerWert (0/X)
 
@@ -583,7 +583,7 @@ Partial Public Class Form1
     Protected Friend plfsrf_VBODeformedLines() As Single
     Protected Friend plfsrf_VBOUndeformedLines() As Single
     Protected Friend plfsrf_VBOForces() As Single
-    Protected Friend plfsrf_VBOForcePoints As List(Of Single)
+    Protected Friend plfsrf_VBOForcePoints As New List(Of Single)
     Protected Friend plfsrf_VBOScale1() As Single
     Protected Friend plfsrf_VBOScale2() As Single
 
@@ -632,8 +632,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Both bounds are Bytes, so each is limited to 0 to 255.
     ''' </summary>
-    Protected Friend plfsrf_MinColor As Byte
-    Protected Friend plfsrf_MaxColor As Byte
+    Protected Friend plfsrf_MinColor As Byte = 0
+    Protected Friend plfsrf_MaxColor As Byte = 255
     Protected Friend plfsrf_Speicherpotenz As Double  'Je höher Speicherpotenz, umso öfter wird SRF-Bild gespeichert
 
     Protected Friend plfsrf_isAnimation As Boolean
@@ -647,11 +647,11 @@ Partial Public Class Form1
     ''' Short holds -32768 to 32767, so an index or repeat count above 32767 cannot be stored in
     ''' these lists.
     ''' </summary>
-    Protected Friend plfsrf_Frames_xindex As List(Of Short)
-    Protected Friend plfsrf_Frames_xwdh As List(Of Short)
-    Protected Friend plfsrf_Frames_yindex As List(Of Short)
-    Protected Friend plfsrf_Frames_ywdh As List(Of Short)
-    Protected Friend plfsrf_Frames_zvalue As List(Of Single)
+    Protected Friend plfsrf_Frames_xindex As New List(Of Short)
+    Protected Friend plfsrf_Frames_xwdh As New List(Of Short)
+    Protected Friend plfsrf_Frames_yindex As New List(Of Short)
+    Protected Friend plfsrf_Frames_ywdh As New List(Of Short)
+    Protected Friend plfsrf_Frames_zvalue As New List(Of Single)
     Protected Friend plfsrf_isloading As Boolean
 
     Protected Friend plfsrf_bAnimationControl As Boolean
@@ -671,7 +671,7 @@ Partial Public Class Form1
     Protected Friend plfsrf_CuttingMomentsOnTool As Boolean
     Protected Friend plfsrf_CuttingForcesOnEdges As Boolean
     Protected Friend plfsrf_bFramehochzaehlen As Boolean
-    Protected Friend plfsrf_Werkzeuggeometrie As List(Of Point3D)
+    Protected Friend plfsrf_Werkzeuggeometrie As New List(Of Point3D)
     Protected Friend plfsrf_iSpeed As Integer
     Protected Friend plfsrf_iSpeedSlowMotion As Integer
     Protected Friend plfsrf_wx_soll As Double
@@ -686,9 +686,9 @@ Partial Public Class Form1
     Protected Friend plfsrf_tx_ist As Double
     Protected Friend plfsrf_ty_ist As Double
     Protected Friend plfsrf_tz_ist As Double
-    Protected Friend plfsrf_Schneidentyp As List(Of String)
+    Protected Friend plfsrf_Schneidentyp As New List(Of String)
     Protected Friend plfsrf_Werkstuecktyp As String
-    Protected Friend plfsrf_Matrizen As List(Of Double)
+    Protected Friend plfsrf_Matrizen As New List(Of Double)
     Protected Friend plfsrf_ZSoll As Single()
     Protected Friend plfsrf_Verfahren As eplfsrfVerfahren
     Protected Friend plfsrf_MinimalerRadius As Single
@@ -717,13 +717,13 @@ Partial Public Class Form1
 
     'Für das "Lineal"
     Protected Friend plfsrf_ShowRulers As Boolean
-    Protected Friend plfsrf_Scale1Pos As Point3D
-    Protected Friend plfsrf_Scale2Pos As Point3D
+    Protected Friend plfsrf_Scale1Pos As New Point3D
+    Protected Friend plfsrf_Scale2Pos As New Point3D
 
     'Für die Mauspositionierung und der Messung der Maße
     Protected Friend plfsrf_SelectedEntityID As Integer
-    Protected Friend plfsrf_MouseMoveFromXY As Point3D
-    Protected Friend plfsrf_MouseMoveFromXZ As Point3D
+    Protected Friend plfsrf_MouseMoveFromXY As New Point3D
+    Protected Friend plfsrf_MouseMoveFromXZ As New Point3D
     Protected Friend plfsrf_DragID As Integer
     Protected Friend plfsrf_HaveMouse As Boolean
 
@@ -745,7 +745,7 @@ Partial Public Class Form1
     Protected Friend plfsrf_Momentskalierung As Double
     Protected Friend byteVorschaudaten As Byte()
 
-    Protected Friend plfsrf_HeaderDoubles As List(Of Double)
+    Protected Friend plfsrf_HeaderDoubles As New List(Of Double)
     Protected Friend plfsrf_HeaderDoublesCount As Integer
 
     Protected Friend plfsrf_iQuadsWithoutWalls As Integer
@@ -771,7 +771,7 @@ Partial Public Class Form1
     Protected Friend pla_arrResults() As pla_arrResult
 
     Protected Friend pla_arrEdges() As Integer
-    Protected Friend pla_arrBeams As List(Of Integer)
+    Protected Friend pla_arrBeams As New List(Of Integer)
 
     Protected Friend pla_arrManuelleLinien() As pla_ManuelleLinie
 
@@ -783,7 +783,7 @@ Partial Public Class Form1
 
     Protected Friend pla_arrCurrentRES() As Single
 
-    Protected Friend pla_arrBalkendurchmesser As List(Of Double)
+    Protected Friend pla_arrBalkendurchmesser As New List(Of Double)
 
     Protected Friend plfall_SelectedVertexID As Integer
     Protected Friend plfall_OldSelectedVertexID As Integer
@@ -792,7 +792,7 @@ Partial Public Class Form1
     ''' use.
     ''' </summary>
     Protected Friend pla_EdgesToVertices() As List(Of Integer)
-    Protected Friend pla_arrRingLinien As List(Of Integer)
+    Protected Friend pla_arrRingLinien As New List(Of Integer)
     ''' <summary>
     ''' This is a Protected Friend Const, so its value is copied into callers at compile time. A
     ''' derived class in another assembly sees a change only after it is rebuilt.
@@ -813,7 +813,7 @@ Partial Public Class Form1
     Protected Friend plfmod_Triangles() As plfmod_sTriangle
     Protected Friend plfmod_Triangles_Backup() As plfmod_sTriangle
     Protected Friend plfmod_Frequenz() As Single
-    Protected Friend plfmod_Entity_Vertex_Mapping As List(Of Integer)
+    Protected Friend plfmod_Entity_Vertex_Mapping As New List(Of Integer)
     Protected Friend plfmod_UFs_Ampl() As Single
     Protected Friend plfmod_UFs_Phase() As Single
     Protected Friend plfmod_Real() As Single
@@ -842,10 +842,10 @@ Partial Public Class Form1
     Protected Friend plfmod_Knoten_Point3D() As Point3D
     Protected Friend plfmod_VBOData() As plfmod_Vertex
 
-    Private plfmod_vboMesh As plfmod_VBOMesh
+    Private plfmod_vboMesh As New plfmod_VBOMesh
 
     'für das Dreiecks-Smoothing
-    Protected Friend plfmod_BigTriangles As List(Of plfmod_BigTriangle)
+    Protected Friend plfmod_BigTriangles As New List(Of plfmod_BigTriangle)
     Protected Friend plfmod_MittlereMaximaleSeitenlaenge As Double
     ''' <summary>
     ''' The array and each List slot start as Nothing, and every slot needs its own New List before
@@ -856,13 +856,13 @@ Partial Public Class Form1
     Protected Friend plfmod_iVBOEntity As Integer
     Protected Friend plfmod_iVertexLabelCoordinates As Integer
 
-    Protected Friend plfmod_LabelData As List(Of String)
+    Protected Friend plfmod_LabelData As New List(Of String)
     Protected Friend plfmod_MaximaleDeformationen() As Double  'Maximaldeformation je Bauteil in der aktuellen Richtung
     Protected Friend plfmod_Knoten_Point3D_TextureCoord() As Single  'wird nur beim Import ermittelt
     Protected Friend plfmod_bIsOperationalModalAnalysis As Boolean
 
     '20220923
-    Private plfmod_Entities As List(Of devDept.Eyeshot.Entities.Entity)
+    Private plfmod_Entities As New List(Of devDept.Eyeshot.Entities.Entity)
     Protected Friend plfmod_bContourPlot As Boolean
     Protected Friend plfmod_iColorScale As eColorScale
     Protected Friend plfmod_ColorTexture1D As TextureBase
@@ -873,9 +873,9 @@ Partial Public Class Form1
     ''' These are separate per-channel Byte arrays (0 to 255 each), and their lengths are not tied
     ''' to one another.
     ''' </summary>
-    Protected Friend plfmod_FarbskalaR() As Byte
-    Protected Friend plfmod_FarbskalaG() As Byte
-    Protected Friend plfmod_FarbskalaB() As Byte
+    Protected Friend plfmod_FarbskalaR(255) As Byte
+    Protected Friend plfmod_FarbskalaG(255) As Byte
+    Protected Friend plfmod_FarbskalaB(255) As Byte
 
     Public Framemittel As Double
     Public Framemax As Double
@@ -895,7 +895,7 @@ Partial Public Class Form1
     Protected Friend view_iScreenshot_BorderTop As Integer
     Protected Friend view_iScreenshot_BorderRight As Integer
     Protected Friend view_iScreenshot_BorderBottom As Integer
-    Protected Friend view_iScreenshot_InitialBorder As Integer
+    Protected Friend view_iScreenshot_InitialBorder As Integer = 100
 
     Protected Friend view_bShowScreenshotArea As Boolean
     Protected Friend view_iBackupColorTheme As eColorTheme
@@ -906,7 +906,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' This list is Nothing until a New List is assigned.
     ''' </summary>
-    Private view_lRotationAngles As List(Of Double)
+    Private view_lRotationAngles As New List(Of Double)
     Private view_bRotationIsRunning As Boolean
     Private view_RotationAxis As Vector3D
 

@@ -1,15 +1,14 @@
 Imports OpenGL
 
-Imports devDept.Eyeshot.Entities
 
 Module Module1
     Private VBOlinebuffer As Integer
     Private VBOlinebufferFE As Integer
-    Private VBOverticesSize As [Integer]
-    Private VBOnormalsSize As [Integer]
-    Private VBOTextureCoordsSize As [Integer]
-    Private VBOlineSize As [Integer]
-    Private VBOlineSizeFE As [Integer]
+    Private VBOverticesSize As Integer
+    Private VBOnormalsSize As Integer
+    Private VBOTextureCoordsSize As Integer
+    Private VBOlineSize As Integer
+    Private VBOlineSizeFE As Integer
 
     'Buffer reference.
     Friend VBOvertexBuffer As Integer = 0
