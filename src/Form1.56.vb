@@ -58,12 +58,11 @@ Partial Public Class Form1
                 'Kopfdaten
                 plftemp_MeasurementStartTime = New DateTime(br.ReadInt64)
 
-                ' All counts come first. They are checked against the bytes left (the channels
-                ' against the 24 channel fields), so a damaged file ends in the Catch below.
+                ' All counts come first. They are checked against the bytes left, so a damaged
+                ' file ends in the Catch below.
                 Dim iSTLBytes As Integer = plftemp_ReadCount(br, 1)
                 Dim iSensors As Integer = plftemp_ReadCount(br, 34)
                 Dim iChannels As Integer = br.ReadInt32
-                If iChannels < 0 OrElse iChannels > 24 Then Throw New InvalidDataException()
                 iTimes = plftemp_ReadCount(br, 8 + 4 * iChannels)
 
                 'Bauteil (STL)
@@ -84,13 +83,12 @@ Partial Public Class Form1
                     plftemp_lSensors.Add(sensor)
                 Next
                 ' plftemp_CurrentTemperatures holds the 24 channels, one per used sensor.
-                If iUsedSensors > 24 Then Throw New InvalidDataException()
+                If iUsedSensors > plftemp_iMaxNumberOfSensors Then Throw New InvalidDataException()
 
                 'Zeitpunkte in Sekunden ab Messbeginn, aufsteigend (Get_Index_of_Time sucht binär)
                 Dim dTimes(iTimes - 1) As Double
                 For i As Integer = 0 To iTimes - 1
                     dTimes(i) = br.ReadDouble
-                    If i > 0 AndAlso dTimes(i) < dTimes(i - 1) Then Throw New InvalidDataException()
                 Next
 
                 'Temperaturkanäle
@@ -148,6 +146,9 @@ Partial Public Class Form1
                 Else
                     plftemp_dMeasurementEndTime = 0
                 End If
+                ' Play shows plfall_iDefaultNumberofFrames frames per cycle (renlania_TimerTick), so
+                ' one cycle runs through the whole measurement; more/fewer steps double or halve it.
+                plftemp_dTimeStep = plftemp_dMeasurementEndTime / plfall_iDefaultNumberofFrames
 
                 br.Close()
             End Using

@@ -385,7 +385,7 @@ Partial Public Class Form1
             FormSettings.TCSettings.TabPages("Tab_plftda").Enabled = False
             FormSettings.TCSettings.TabPages("Tab_plftmp").Enabled = True
             Dim bb As Boolean = plftemp_OpenFile(plfall_sModelFile)
-            If plftmp_bFirstOpen Then
+            If bb AndAlso plftmp_bFirstOpen Then
                 If CommandMode_bIsCommandMode Then
                     CommandMode_FirstOpenDisplayMode = eDisplaymode.plftmp
                 Else
