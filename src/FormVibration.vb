@@ -184,9 +184,9 @@ Public Class FormVibration
         Dim minz As Double
         Dim maxz As Double
 
-        ' l stops at iFrame_Ende - dt, so the last read index l + dt - 1 stays below iFrame_Ende.
+        ' l stops at iFrame_Ende - dt + 1, so the last read index l + dt - 1 is at most iFrame_Ende.
         ' If the range is shorter than dt, no bucket is built and the lists stay empty.
-        For l = iFrame_Start To iFrame_Ende - dt Step dt
+        For l = iFrame_Start To iFrame_Ende - dt + 1 Step dt
             If dt > 1 Then
                 minx = Double.MaxValue
                 maxx = Double.MinValue
@@ -499,57 +499,57 @@ Public Class FormVibration
         ' the step 0.2, and the limits become 0 and 1.0.
         If timediff >= 1.0 And timediff <= 2.0 Then
             schrittzeit = 0.5
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.5 And timediff < 1.0 Then
             schrittzeit = 0.2
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.2 And timediff < 0.5 Then
             schrittzeit = 0.1
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.1 And timediff < 0.2 Then
             schrittzeit = 0.05
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.05 And timediff < 0.1 Then
             schrittzeit = 0.02
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.02 And timediff < 0.05 Then
             schrittzeit = 0.01
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.01 And timediff < 0.02 Then
             schrittzeit = 0.005
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.005 And timediff < 0.01 Then
             schrittzeit = 0.002
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.002 And timediff < 0.005 Then
             schrittzeit = 0.001
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.001 And timediff < 0.002 Then
             schrittzeit = 0.0005
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
         If timediff >= 0.0005 And timediff < 0.001 Then
             schrittzeit = 0.0002
-            zeitmin = CLng(zeitmin / schrittzeit) \ 1 * schrittzeit
+            zeitmin = (CLng(zeitmin / schrittzeit) \ 1) * schrittzeit
             zeitmax = (CLng(zeitmax / schrittzeit) \ 1 + 1) * schrittzeit
         End If
 
