@@ -43,18 +43,21 @@ Partial Public Class Form1
 
                 If MysVersion = "renlania GmbH plftda V2013.4.1.0.0.0" Then
                 ElseIf plfall_iLanguage = eLanguage.Deutsch Then
-                    MsgCaption = sfile & vbCrLf & "ist keine gültige *.plfmod-Datei"
+                    MsgCaption = sfile & vbCrLf & "ist keine gültige *.plftda-Datei"
                     MsgBox(MsgCaption, MsgBoxStyle.Exclamation, synoBex)
+                    plfall_Progressbar.Visible = False
                     Return False
                 Else
-                    MsgCaption = sfile & vbCrLf & "is not a valid *.plfmod-file"
+                    MsgCaption = sfile & vbCrLf & "is not a valid *.plftda-file"
                     MsgBox(MsgCaption, MsgBoxStyle.Exclamation, synoBex)
+                    plfall_Progressbar.Visible = False
                     Return False
                 End If
 
                 VP.Entities.Clear()
 
                 Reset_All()
+                plftda_Result = New struc_plftda_Result
 
                 plfall_iDisplayMode = eDisplaymode.plftda
 

@@ -318,9 +318,9 @@ Partial Public Class Form1
                 ' Keine Aktion
             Else
                 If plfall_iLanguage = eLanguage.Deutsch Then
-                    sMSG = sfile + vbNewLine + "ist keine gültige *.plfmod-Datei"
+                    sMSG = sfile + vbNewLine + "ist keine gültige *.plftda-Datei"
                 Else
-                    sMSG = sfile + vbNewLine + "is not a valid *.plfmod-file"
+                    sMSG = sfile + vbNewLine + "is not a valid *.plftda-file"
                 End If
                 MsgBox(sMSG, MsgBoxStyle.Exclamation, Me.synoBex)
                 Exit Sub
