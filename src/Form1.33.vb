@@ -70,8 +70,8 @@ Partial Public Class Form1
                 Amplif = (-1000000.0F)
 
                 For iStart = 0 To plfmod_Results.Length - 1
-                    If plfmod_Results(plfmod_iresult).Individuelle_Verstaerkung > Amplif Then
-                        Amplif = plfmod_Results(plfmod_iresult).Individuelle_Verstaerkung
+                    If plfmod_Results(iStart).Individuelle_Verstaerkung > Amplif Then
+                        Amplif = plfmod_Results(iStart).Individuelle_Verstaerkung
                     End If
                 Next
 
@@ -320,11 +320,12 @@ Partial Public Class Form1
             knNr = 0
             For iBauteil = 0 To UBound(plfmod_Bauteile)
                 If plfmod_Bauteile(iBauteil).bShow = True Then
-                    ' Labels are matched to points by running position, so each part's label range
-                    ' must follow the node order. The counter must advance for hidden parts too.
+                    ' Labels lie in the order of the point entities, so the running position finds
+                    ' the node number in plfmod_Entity_Vertex_Mapping. The counter must advance for
+                    ' hidden parts too.
                     For iStart = plfmod_Bauteile(iBauteil).Entities_Labels_Start To plfmod_Bauteile(iBauteil).Entities_Labels_Ende
                         ' Setze die Position des Labels
-                        VP.Labels(iStart).AnchorPoint = plfmod_Knoten_Point3D(knNr)
+                        VP.Labels(iStart).AnchorPoint = plfmod_Knoten_Point3D(plfmod_Knoten_Mapping(plfmod_Entity_Vertex_Mapping(knNr)))
                         ' Label-Sichtbarkeit setzen
                         VP.Labels(iStart).Visible = True
                         knNr = knNr + 1
@@ -350,9 +351,11 @@ Partial Public Class Form1
                 For iStart = plfmod_Bauteile(iBauteil).Entities_Labels_Start To plfmod_Bauteile(iBauteil).Entities_Labels_Ende
                     bPunktDarstellen = False
                     For i = 0 To plftda_Result.arrMesspunkte.Count - 1
-                        ' A label becomes visible if any measuring point maps to its running
-                        ' position. This costs one pass over all measuring points per label.
-                        If plfmod_Knoten_Mapping(plftda_Result.arrMesspunkte(i)) = knNr Then
+                        ' A label becomes visible if any measuring point is its node. Labels lie
+                        ' in the order of the point entities, so the running position finds the
+                        ' node in plfmod_Entity_Vertex_Mapping. This costs one pass over all
+                        ' measuring points per label.
+                        If plftda_Result.arrMesspunkte(i) = plfmod_Entity_Vertex_Mapping(knNr) Then
                             bPunktDarstellen = True
 
                             iKnoten_Nr = plftda_Result.arrMesspunkte(i)
@@ -360,7 +363,7 @@ Partial Public Class Form1
                             iKnotenNummer = plfmod_Knoten_Mapping(iKnoten_Nr)
 
                             ' Setze die Position des Labels
-                            VP.Labels(iStart).AnchorPoint = plfmod_Knoten_Point3D(knNr)
+                            VP.Labels(iStart).AnchorPoint = plfmod_Knoten_Point3D(iKnotenNummer)
 
                             ' Label-Sichtbarkeit setzen
                             VP.Labels(iStart).Visible = True
@@ -388,8 +391,7 @@ Partial Public Class Form1
                     For iStart = plfmod_Bauteile(iBauteil).Entities_Punkte_Start To plfmod_Bauteile(iBauteil).Entities_Punkte_Ende
                         ' Setze die Position des Punktes
                         iKnoten_Mapping = plfmod_Knoten_Mapping(plfmod_Entity_Vertex_Mapping(knNr))
-                        ' The point takes the deformed position at the running counter.
-                        plfmod_Entities(iStart).Vertices(0) = plfmod_Knoten_Point3D(knNr)
+                        plfmod_Entities(iStart).Vertices(0) = plfmod_Knoten_Point3D(iKnoten_Mapping)
                         plfmod_Entities(iStart).Visible = True
 
                         knNr = knNr + 1
@@ -422,7 +424,7 @@ Partial Public Class Form1
                     ' Setze die Position des Messpunktes, Anzeige nur wenn Bauteil angezeigt
                     bPunktDarstellen = False
                     For i = 0 To plftda_Result.arrMesspunkte.Count - 1
-                        If plfmod_Knoten_Mapping(plftda_Result.arrMesspunkte(i)) = knNr Then
+                        If plftda_Result.arrMesspunkte(i) = plfmod_Entity_Vertex_Mapping(knNr) Then
                             bPunktDarstellen = True
 
                             iKnoten_Nr = plftda_Result.arrMesspunkte(i)
@@ -548,7 +550,7 @@ Partial Public Class Form1
                         Or plfmod_iTransparentFaces = eTransparentFaces._1_Colors)) Or
             (plfall_iDisplayMode = eDisplaymode.plftda _
                     And (plftda_iTransparentFaces = eTransparentFaces._0_No_Transparency _
-                        Or plfmod_iTransparentFaces = eTransparentFaces._1_Colors)) Then
+                        Or plftda_iTransparentFaces = eTransparentFaces._1_Colors)) Then
             plfmod_CreateVBO()
 
             ' Testpoint

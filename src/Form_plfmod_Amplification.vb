@@ -52,7 +52,7 @@ Public Class Form_plfmod_Amplification
         If Frame < NumericUpDown_Frame.Minimum Then Frame = NumericUpDown_Frame.Minimum
         If Frame > NumericUpDown_Frame.Maximum Then Frame = NumericUpDown_Frame.Maximum
         NumericUpDown_Frame.Value = Frame
-        Form1.plfall_iFrameNumber = Frame
+        Form1.plfall_iFrameNumber = Frame - 1
         Form1.plfmod_ShowResults_perFrame()
         bUserChange = False
     End Sub
