@@ -120,9 +120,9 @@ Partial Public Class Form1
                 ' Scales the unamplified displacement to 0..1 against the maximum for this
                 ' frequency, so colours do not change with the amplification slider. For example,
                 ' 0.3 / 1.2 = 0.25. If d is 0 the ratio is Infinity, clamped to 1, or NaN when the
-                ' displacement is also 0, and NaN passes both limits unchanged.
+                ' displacement is also 0 (a file without FRF data), which is taken as 0.
                 Dim Texturkoordinate As Single = VerschiebungGesamt / d
-                If Texturkoordinate < 0 Then
+                If Texturkoordinate < 0 Or Single.IsNaN(Texturkoordinate) Then
                     Texturkoordinate = 0
                 End If
                 If Texturkoordinate > 1 Then
@@ -520,9 +520,9 @@ Partial Public Class Form1
 
                                 ' The line colour is the mean of the palette colours at both
                                 ' endpoints.
-                                Texturwert_rot = Round((plfall_texColors(iTexturwert0).R + plfall_texColors(iTexturwert1).R) / 2)
-                                Texturwert_gelb = Round((plfall_texColors(iTexturwert0).G + plfall_texColors(iTexturwert1).G) / 2)
-                                Texturwert_gruen = Round((plfall_texColors(iTexturwert0).B + plfall_texColors(iTexturwert1).B) / 2)
+                                Texturwert_rot = Round((CInt(plfall_texColors(iTexturwert0).R) + plfall_texColors(iTexturwert1).R) / 2)
+                                Texturwert_gelb = Round((CInt(plfall_texColors(iTexturwert0).G) + plfall_texColors(iTexturwert1).G) / 2)
+                                Texturwert_gruen = Round((CInt(plfall_texColors(iTexturwert0).B) + plfall_texColors(iTexturwert1).B) / 2)
 
                                 plfmod_Entities(iStart).Color = Color.FromArgb(CByte(Texturwert_rot), CByte(Texturwert_gelb), CByte(Texturwert_gruen))
 

@@ -84,9 +84,14 @@ Public Class PlfmodTests
         Assert.Equal(" 2", f.VP.Labels(1).Text)
         f.TSM_plfmod_MeasuringPointCoordinates.PerformClick()
         Assert.Equal(" 2 (" & Format(100.0F, "0.0") & "/" & Format(0.0F, "0.0") & "/" & Format(0.0F, "0.0") & ")", f.VP.Labels(1).Text)
-        Dim bFaces = f.plfmod_bShowFaces
+        If Not f.plfmod_bShowFaces Then f.TSM_plfmod_Faces.PerformClick()
+        ' Transparent faces: one mesh per polygon of the plate (its two triangles), on the deformed nodes.
+        f.plfmod_AccurateTransparency()
+        Assert.Equal(19, f.VP.Entities.Count)
+        Near(Node(4, 1, 0, 2, 0), f.VP.Entities(17).Vertices(4))
         f.TSM_plfmod_Faces.PerformClick()
-        Assert.Equal(Not bFaces, f.plfmod_bShowFaces)
+        Assert.False(f.plfmod_bShowFaces)
+        Assert.Equal(17, f.VP.Entities.Count)
     End Sub
 
     <Fact>
@@ -185,7 +190,11 @@ Public Class PlfmodTests
 
     <Fact>
     Public Sub FileWithoutFrfOpensUndeformedAndOffersNoFrf()
-        Dim f = Open(False)
+        ' Faces coloured by displacement (settings): zero displacement is the lowest colour.
+        Dim f = App.Start()
+        f.plfmod_iTransparentFaces = Form1.eTransparentFaces._1_Colors
+        f.plfall_Oeffnen(P.Write(Path.Combine(App.TempDir(), "m.plfmod"), False), True)
+        Assert.Equal(f.plfall_texColors(0), f.VP.Entities(15).Color)
         Assert.Equal(2, f.plfmod_Bauteile.Length)
         Assert.False(Forms.Form_Results.Visible)
         Near(New Point3D(0, 0, 200), f.VP.Labels(5).AnchorPoint)
