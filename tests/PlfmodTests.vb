@@ -16,16 +16,24 @@ Public Class PlfmodTests
         End Get
     End Property
 
-    Private Shared Function Open(Optional bFRF As Boolean = True) As Form1
-        Return App.Open(P.Write(Path.Combine(App.TempDir(), "m.plfmod"), bFRF))
+    ''' <summary>Frames per cycle (settings).</summary>
+    Private Shared N As Integer
+
+    ''' <summary>Opens as the side menu does, with faces in part colours (the settings' default).</summary>
+    Private Shared Function Open(Optional bFRF As Boolean = True, Optional faces As Form1.eTransparentFaces = Form1.eTransparentFaces._0_No_Transparency) As Form1
+        Dim f = App.Start()
+        f.plfmod_iTransparentFaces = faces
+        f.plfall_Oeffnen(P.Write(Path.Combine(App.TempDir(), "m.plfmod"), bFRF), True)
+        N = f.plfall_iFrameNumberMAX + 1
+        Return f
     End Function
 
-    ''' <summary>Node m deformed as perFrame computes it: ampl · cos(phase + frame·2π/48 + phase offset) · amplification · gain / 8.</summary>
+    ''' <summary>Node m deformed as perFrame computes it: ampl · cos(phase + frame·2π/N + phase offset) · amplification · gain / 8.</summary>
     Private Shared Function Node(m As Integer, iFreq As Integer, iFrame As Integer, gain As Single, phase As Single) As Point3D
         Dim a As Single = CSng(P.Amplification * gain / 8)
         Dim d(2) As Double
         For k = 0 To 2
-            d(k) = P.Ampl(m, k, iFreq) * Math.Cos(CSng(P.Phase(m, k, iFreq)) + iFrame * 2 * Math.PI / 48 + phase) * a
+            d(k) = P.Ampl(m, k, iFreq) * Math.Cos(CSng(P.Phase(m, k, iFreq)) + iFrame * 2 * Math.PI / N + phase) * a
         Next
         Return New Point3D(P.NodeXYZ(m)(0) + d(0), P.NodeXYZ(m)(1) + d(1), P.NodeXYZ(m)(2) + d(2))
     End Function
@@ -120,9 +128,9 @@ Public Class PlfmodTests
 
         Raise(Forms.Form_Results.DG_Results, "OnCellClick", New DataGridViewCellEventArgs(0, 1))
         Assert.Equal(1, f.plfmod_iresult)
-        ' Phase π/2 of mode 2 is frame 12 of 48.
-        Assert.Equal(12, f.plfall_iFrameNumber)
-        Near(Node(2, 3, 12, 1, CSng(Math.PI / 2)), f.VP.Labels(1).AnchorPoint)
+        ' Phase π/2 of mode 2 is a quarter of the cycle.
+        Assert.Equal(N \ 4, f.plfall_iFrameNumber)
+        Near(Node(2, 3, N \ 4, 1, CSng(Math.PI / 2)), f.VP.Labels(1).AnchorPoint)
     End Sub
 
     <Fact>
@@ -139,10 +147,10 @@ Public Class PlfmodTests
         d.NumericUpDown_Amplification.Value = 4
         Assert.Equal(4.0F, f.plfmod_Results(0).Individuelle_Verstaerkung)
         Near(Node(0, 1, 0, 4, 0), f.VP.Labels(0).AnchorPoint)
-        d.NumericUpDown_Frame.Value = 13
+        d.NumericUpDown_Frame.Value = N \ 4 + 1
         Assert.Equal(CSng(Math.PI / 2), f.plfmod_Results(0).Individueller_Phasenwinkel, 5)
-        Assert.Equal(12, f.plfall_iFrameNumber)
-        Near(Node(0, 1, 12, 4, CSng(Math.PI / 2)), f.VP.Labels(0).AnchorPoint)
+        Assert.Equal(N \ 4, f.plfall_iFrameNumber)
+        Near(Node(0, 1, N \ 4, 4, CSng(Math.PI / 2)), f.VP.Labels(0).AnchorPoint)
         d.Close()
     End Sub
 
@@ -191,9 +199,7 @@ Public Class PlfmodTests
     <Fact>
     Public Sub FileWithoutFrfOpensUndeformedAndOffersNoFrf()
         ' Faces coloured by displacement (settings): zero displacement is the lowest colour.
-        Dim f = App.Start()
-        f.plfmod_iTransparentFaces = Form1.eTransparentFaces._1_Colors
-        f.plfall_Oeffnen(P.Write(Path.Combine(App.TempDir(), "m.plfmod"), False), True)
+        Dim f = Open(False, Form1.eTransparentFaces._1_Colors)
         Assert.Equal(f.plfall_texColors(0), f.VP.Entities(15).Color)
         Assert.Equal(2, f.plfmod_Bauteile.Length)
         Assert.False(Forms.Form_Results.Visible)
