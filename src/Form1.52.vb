@@ -486,14 +486,11 @@ Partial Public Class Form1
         ' The clipboard must hold the cropped image before PasteSpecial, which pastes the
         ' clipboard content as a bitmap.
         Clipboard.SetImage(BMCha)
-        BMCha.Dispose()
         BM.Dispose()
 
         Dim pptapp As Microsoft.Office.Interop.PowerPoint.Application
 
 
-        Dim guid As New Guid("91493441-5A91-11CF-8700-00AA0060263B")
-        pptapp = DirectCast(Activator.CreateInstance(Runtime.InteropServices.Marshal.GetTypeFromCLSID(guid)), Microsoft.Office.Interop.PowerPoint.Application)
 
         Dim oPres As Microsoft.Office.Interop.PowerPoint.Presentation
         Dim oSlide As Microsoft.Office.Interop.PowerPoint.Slide

@@ -1148,7 +1148,6 @@ Public Class Form_Screenshot
             g.DrawImage(oScreenshot, destRect, srcRect, GraphicsUnit.Pixel)
         End Using
         Clipboard.SetImage(croppedBitmap)
-        croppedBitmap.Dispose()
         oScreenshot.Dispose()
         Dim oShape As Microsoft.Office.Interop.PowerPoint.Shape
         Dim objPresentation As Microsoft.Office.Interop.PowerPoint.Presentation

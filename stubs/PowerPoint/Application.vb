@@ -66,7 +66,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
     Public Class Selection
         Private ReadOnly oWindow As DocumentWindow
         Friend eType As PpSelectionType = PpSelectionType.ppSelectionNone
-        ' No member the program calls selects a shape, so this stays empty.
+        ' The shapes a paste into the shown slide leaves selected.
         Friend ReadOnly lShapes As New List(Of Shape)
 
         Friend Sub New(window As DocumentWindow)

@@ -18,10 +18,12 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ppWindowMaximized = 3
     End Enum
 
-    ' ppSelectionSlides is what Slide.Select leaves in the window's selection.
+    ' ppSelectionSlides is what Slide.Select leaves in the window's selection, ppSelectionShapes
+    ' what a paste into the shown slide leaves.
     Public Enum PpSelectionType
         ppSelectionNone = 0
         ppSelectionSlides = 1
+        ppSelectionShapes = 2
     End Enum
 
 End Namespace

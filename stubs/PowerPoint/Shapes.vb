@@ -36,18 +36,15 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Property
 
         ' Pastes the clipboard image as a picture on top, centred on the slide, with the image's
-        ' pixel size as its size. The program pastes a bitmap, not linked, not as an icon.
+        ' pixel size as its size, and selects it when the window shows this slide. The program
+        ' pastes a bitmap, not linked, not as an icon.
         Public Function PasteSpecial(Optional DataType As PpPasteDataType = 0, Optional DisplayAsIcon As MsoTriState = MsoTriState.msoFalse,
                                      Optional IconFileName As String = "", Optional IconIndex As Integer = 0, Optional IconLabel As String = "",
                                      Optional Link As MsoTriState = MsoTriState.msoFalse) As ShapeRange
             Dim oSize As Size
             Dim oSource As Image = MonoClipboardImage()
             If oSource IsNot Nothing Then
-                Try
-                    oSize = oSource.Size
-                Catch ex As ArgumentException
-                    Throw New COMException("Shapes.PasteSpecial: the picture on the clipboard has been disposed.")
-                End Try
+                oSize = oSource.Size
             Else
                 Using oImage As Image = Clipboard.GetImage()
                     If oImage Is Nothing Then Throw New COMException("Shapes.PasteSpecial: the clipboard holds no picture.")
@@ -60,6 +57,12 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Dim oPageSetup As PageSetup = oSlide.oPresentation.PageSetup
             Dim oShape As New Shape(Me, (oPageSetup.SlideWidth - sngWidth) / 2, (oPageSetup.SlideHeight - sngHeight) / 2, sngWidth, sngHeight)
             lShapes.Add(oShape)
+            Dim oWindow As DocumentWindow = oSlide.oPresentation.Window
+            If oWindow.oSlide Is oSlide Then
+                oWindow.Selection.lShapes.Clear()
+                oWindow.Selection.lShapes.Add(oShape)
+                oWindow.Selection.eType = PpSelectionType.ppSelectionShapes
+            End If
             Return New ShapeRange(New List(Of Shape) From {oShape})
         End Function
 
