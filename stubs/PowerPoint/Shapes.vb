@@ -72,9 +72,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Return oShape
         End Function
 
-        ' Mono's X11 clipboard keeps the image given to Clipboard.SetImage as its source but serves no
-        ' picture format, so Clipboard.GetImage answers Nothing there; the picture is read from that
-        ' source. Nothing elsewhere (Windows, or no picture on Mono's clipboard).
+        ' Mono's X11 clipboard keeps the image given to Clipboard.SetImage as its source (not a copy)
+        ' but serves no picture format to its own process: Clipboard.GetImage and
+        ' GetDataObject().GetData(DataFormats.Bitmap) answer Nothing there. So the picture is read
+        ' from that source. Nothing elsewhere (Windows, or no picture on Mono's clipboard).
         Private Shared Function MonoClipboardImage() As Image
             Dim tX11 As Type = GetType(Clipboard).Assembly.GetType("System.Windows.Forms.XplatUIX11")
             If tX11 Is Nothing Then Return Nothing
