@@ -553,6 +553,12 @@ Partial Public Class Form1
     Private Sub TSMSide_Save_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSMSide_Save.Click
         Me.Text = synoBex
         Dim bWriteIsPossible As Boolean = True
+        ' A .pla model has no writer of its own; it is saved by converting it (Save As), before
+        ' the .pla file could be truncated below.
+        If plfall_iDisplayMode = eDisplaymode.pla Then
+            TSMSide_SaveAs_Click(Nothing, Nothing)
+            Exit Sub
+        End If
         Try
             ' FileMode.Create truncates an existing file to zero length, and the writer for the
             ' display mode then rewrites it. If the file cannot be opened or the path is empty,

@@ -210,14 +210,16 @@ Partial Public Class FormSettings
 
             ComboBox_plfmod_ColorScales.Items.Clear()
             ComboBox_plfmod_ColorScales.Items.Add("renlania")
-            ComboBox_plfmod_ColorScales.Items.Add("Iso")
-            ComboBox_plfmod_ColorScales.Items.Add("Pastel")
             ComboBox_plfmod_ColorScales.Items.Add("renlania (log)")
-            ComboBox_plfmod_ColorScales.Items.Add("Iso (log)")
-            ComboBox_plfmod_ColorScales.Items.Add("Pastel (log)")
-            ' Here the stored scale is used directly as the index into six entries, unlike the
-            ' two-entry mapping in the German branch.
-            ComboBox_plfmod_ColorScales.SelectedIndex = My.Forms.Form1.plfmod_iColorScale
+
+            ' The same two entries and mapping as in the German branch, which the handler reads
+            ' back: index 1 is _3_renlania_log, index 0 plain renlania.
+            Select Case My.Forms.Form1.plfmod_iColorScale
+                Case Form1.eColorScale._3_renlania_log
+                    ComboBox_plfmod_ColorScales.SelectedIndex = 1
+                Case Else
+                    ComboBox_plfmod_ColorScales.SelectedIndex = 0
+            End Select
 
             CheckBox_plftemp_ShowEdges.Text = "Show Edges"
             Label_plftemp_Transparency.Text = "Transparency"

@@ -13,8 +13,10 @@ Partial Public Class FormSettings
         ' Load.
         bIsLoading = True
         ' The current language is read from Form1, not from the language box, so this can run
-        ' before that box is filled.
+        ' before that box is filled. The language routine clears the flag when it ends, so it is
+        ' set again for the rest of Load.
         Sprache_umstellen()
+        bIsLoading = True
 
         Select Case My.Forms.Form1.plfall_iProjection
             Case Form1.eProjection._0_Ortho
