@@ -152,7 +152,7 @@ Partial Public Class Form1
         Dim weight As Double
         Dim time As Double
         '-----------------------------------------------------------------------------------------------------------------------
-        iAnzahlRotationAngles = CInt(0.5 * plfall_iRotationTime / 0.02) \ 2 * 2 'Gerade Zahl, durch 2 teilbar
+        iAnzahlRotationAngles = (CInt(0.5 * plfall_iRotationTime / 0.02) \ 2) * 2 'Gerade Zahl, durch 2 teilbar
         ' A very short rotation time rounds to 0 steps. One step is the minimum, which gives a
         ' two-entry list (+weight, -weight) that still passes the Count > 1 check in the tick
         ' handler.

@@ -880,7 +880,7 @@ Partial Public Class Form1
     Public Framemittel As Double
     Public Framemax As Double
 
-    Private CommandMode_FirstOpenDisplayMode As eDisplaymode
+    Private CommandMode_FirstOpenDisplayMode As eDisplaymode = eDisplaymode.None
     Private CommandMode_bIsCommandMode As Boolean
 
     Private ter_BackupContextMenuStrip As ContextMenuStrip

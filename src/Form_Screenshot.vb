@@ -413,8 +413,8 @@ Public Class Form_Screenshot
             iMarginVertical = (iHeight - iHeightTmp) \ 2
         End If
         Dim rc As New RectangleF(Form1.view_iScreenshot_BorderLeft - iMarginHorizontal, Form1.view_iScreenshot_BorderBottom, iWidth, iHeight)
-        iWidth = CInt(dFactor * iWidth) \ 2 * 2 'Sicherstellung das dFactor ein ganzzahligen Wert ergibt
-        iHeight = CInt(dFactor * iHeight) \ 2 * 2
+        iWidth = (CInt(dFactor * iWidth) \ 2) * 2 'Sicherstellung das dFactor ein ganzzahligen Wert ergibt
+        iHeight = (CInt(dFactor * iHeight) \ 2) * 2
         Dim sz As New Size(iWidth, iHeight)
         Form1.view_bShowScreenshotArea = False
         Form1.VP.CoordinateSystemIcon.Visible = False

@@ -199,8 +199,12 @@ Public Class CommonTests
         Dim dFocal As Double = f.VP.Camera.FocalLength
         Press(f, Keys.PageUp)
         Assert.Equal(dFocal / 1.02, f.VP.Camera.FocalLength, 6)
+        f.plfall_iRotationTime = 5
         Press(f, Keys.F12)
         Assert.True(f.Timer_Rotate.Enabled)
+        ' Half of a 5 s swing at 20 ms per tick is 125 steps, made even: 124; the list holds both halves.
+        Dim lAngles = DirectCast(GetType(Form1).GetField("view_lRotationAngles", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), List(Of Double))
+        Assert.Equal(248, lAngles.Count)
         Press(f, Keys.F12)
         Assert.False(f.Timer_Rotate.Enabled)
         f.MENU_plfsim_MeasureDistance.PerformClick()
@@ -239,16 +243,21 @@ Public Class CommonTests
         Dim iTheme As Form1.eColorTheme = f.plfall_ColorTheme
         f.MENU_plfsim_Screenshotbereichfestlegen.PerformClick()
         Dim s As Form_Screenshot = Global.synoBex.My.MyProject.Forms.Form_Screenshot
-        Assert.True(s.Visible)
-        Assert.True(f.view_bShowScreenshotArea)
-        Assert.Equal(Form1.eColorTheme.White, f.plfall_ColorTheme)
-        s.NumericUpDown_Breite.Value = 800
-        s.NumericUpDown_Hoehe.Value = 700
-        Clipboard.SetText("-")
-        s.TabControl1.SelectedIndex = 1
-        s.CB_HochBitmap.PerformClick()
-        Assert.True(Clipboard.ContainsImage())      ' Mono cannot read its own image back (GetImage), other programs can
-        s.Close()
+        Try
+            Assert.True(s.Visible)
+            Assert.True(f.view_bShowScreenshotArea)
+            Assert.Equal(Form1.eColorTheme.White, f.plfall_ColorTheme)
+            ' The frames of the video: the area inside the 100-pixel borders, widened to whole 16 pixels.
+            Assert.Equal(New Size(((f.VP.Width - 200) \ 16 + 1) * 16, ((f.VP.Height - 200) \ 16 + 1) * 16), s.CaptureScreen(1).Size)
+            s.NumericUpDown_Breite.Value = 800
+            s.NumericUpDown_Hoehe.Value = 700
+            Clipboard.SetText("-")
+            s.TabControl1.SelectedIndex = 1
+            s.CB_HochBitmap.PerformClick()
+            Assert.True(Clipboard.ContainsImage())      ' Mono cannot read its own image back (GetImage), other programs can
+        Finally
+            s.Close()
+        End Try
         Assert.False(f.view_bShowScreenshotArea)
         Assert.Equal(iTheme, f.plfall_ColorTheme)
     End Sub
