@@ -320,6 +320,12 @@ Public Class CommonTests
             Assert.Equal(50.0, f.plfall_ResultLinks(1).Frequency)
             Assert.Equal(1, c.ChartFRF.Series(3).Points.Count)
             k.Close()
+            d = Global.synoBex.My.MyProject.Forms.FormImportFRFplfsim
+            d.Show(f)
+            d.CheckBox_G2.Checked = False           ' drop the Y channel
+            d.CB_OK.PerformClick()
+            Assert.Equal("", f.plfall_arrGYYREL_Name)
+            Assert.Equal("GXX,WZG", f.plfall_arrGXXREL_Name)
         Finally
             Thread.CurrentThread.CurrentCulture = ci
         End Try
