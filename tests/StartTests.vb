@@ -1,3 +1,5 @@
+Imports System.Collections.ObjectModel
+Imports System.Reflection
 Imports synoBex
 
 <Collection("UI")>
@@ -11,6 +13,32 @@ Public Class StartTests
         Assert.IsAssignableFrom(Of devDept.Eyeshot.Entities.Mesh)(f.VP.Entities(1))
         Assert.Equal(13, f.VP.ToolBar.Buttons.Count)
         Assert.Equal("synoBex", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub OneFileOnTheCommandLineOpensAtStart()
+        Dim sFile As String = Path.Combine(App.TempDir(), "start.plftmp")
+        PlftmpFile.Write(sFile)
+        Dim oApp = Global.synoBex.My.MyProject.Application
+        Dim pArgs As PropertyInfo = GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic)
+        pArgs.SetValue(oApp, New ReadOnlyCollection(Of String)({sFile}))
+        Try
+            Dim f As Form1 = App.Start()
+            Assert.Equal(Form1.eDisplaymode.plftmp, f.plfall_iDisplayMode)
+            Assert.Contains(f.VP.Entities, Function(e) e.LayerName = "Temperatures")
+        Finally
+            pArgs.SetValue(oApp, New ReadOnlyCollection(Of String)(New String() {}))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheMainWindowSavesTheSettings()
+        Dim f As Form1 = App.Start()
+        Dim iFrames As Integer = f.plfall_iDefaultNumberofFrames
+        f.plfall_iDefaultNumberofFrames = iFrames + 1
+        f.Close()
+        Assert.Equal(iFrames + 1, Global.synoBex.My.MySettings.Default.DefaultNumberofFrames)
+        Global.synoBex.My.MySettings.Default.DefaultNumberofFrames = iFrames
     End Sub
 
 End Class
