@@ -36,7 +36,7 @@ Partial Public Class Form1
             Using br As BinaryReader = New BinaryReader(File.Open(sfile, FileMode.Open, FileAccess.Read), myEncoding)
 
                 Dim sInfo As String = br.ReadString
-                If sInfo = "renlania GmbH plftmp V2025.1.1.0.0.0" Then
+                If sInfo = "synoBex plftmp V2025.1.1.0.0.0" Then
                 Else
                     Dim msgText As String
                     If plfall_iLanguage = eLanguage.Deutsch Then

@@ -207,6 +207,7 @@ Partial Class Form1
         '
         'VP
         '
+        Me.VP.AllowDrop = True
         Me.VP.Cursor = System.Windows.Forms.Cursors.Default
         Me.VP.Dock = System.Windows.Forms.DockStyle.Fill
         Me.VP.FastZPR = False

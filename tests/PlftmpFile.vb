@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Public Module PlftmpFile
 
-    Public Const Header As String = "renlania GmbH plftmp V2025.1.1.0.0.0"
+    Public Const Header As String = "synoBex plftmp V2025.1.1.0.0.0"
     Public ReadOnly StartTime As New DateTime(2024, 3, 1, 8, 0, 0)
     Public Const NumberOfTimePoints As Integer = 21
     Public Const TimeStepSeconds As Double = 15.0

@@ -339,7 +339,6 @@ Namespace devDept.Eyeshot
 
         ''' <summary>The buttons in a row, centred at the top of the viewport.</summary>
         Public Function GetBounds(vp As Viewport) As Rectangle
-            If Not Visible Then Return Rectangle.Empty
             Dim n As Integer = Buttons.Where(Function(b) b.Visible).Count
             Return New Rectangle((vp.Size.Width - n * ButtonSize) \ 2, 4, n * ButtonSize, ButtonSize)
         End Function
