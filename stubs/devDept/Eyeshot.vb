@@ -2,7 +2,8 @@
 ' program draws with. A renderer is not rebuilt: ViewportLayout is a plain UserControl that keeps
 ' its state (entities, labels, camera, toolbar, settings), paints its background, its toolbar
 ' buttons and the overlay (DrawOverlay) with GDI+, and raises the ordinary WinForms events. It
-' draws no 3-D scene, and picking finds nothing.
+' draws no 3-D scene: in its place each visible entity's box is filled in grey, on screen and in
+' captures (so screenshot areas and crops find the model). Picking finds nothing.
 Imports devDept.Eyeshot.Entities
 Imports devDept.Eyeshot.Labels
 Imports devDept.Geometry
@@ -430,13 +431,13 @@ Namespace devDept.Eyeshot
             Owner?.ZoomFit()
         End Sub
 
-        ''' <summary>A blank image of the asked size: the stand-in renders no scene.</summary>
         Public Function RenderToBitmap(size As Size, scale As Double, a As Boolean, b As Boolean, c As Boolean) As Bitmap
-            Return Owner.BlankImage(size)
+            Return Owner.Capture(Owner.ClientRectangle, size)
         End Function
 
+        ''' <summary>The area counts its Y from the bottom of the viewport.</summary>
         Public Function RenderToBitmap(area As RectangleF, size As Size, scale As Double, a As Boolean, b As Boolean, c As Boolean) As Bitmap
-            Return Owner.BlankImage(size)
+            Return Owner.Capture(New RectangleF(area.X, Owner.ClientSize.Height - area.Y - area.Height, area.Width, area.Height), size)
         End Function
     End Class
 
@@ -766,31 +767,62 @@ Namespace devDept.Eyeshot
             Return True
         End Function
 
-        Friend Function BlankImage(size As Size) As Bitmap
+        ''' <summary>
+        ''' What the stand-in shows instead of a rendered scene: the background, the box of each
+        ''' visible entity in the orthographic mapping of WorldToScreen, and the coordinate-system
+        ''' icon's axes.
+        ''' </summary>
+        Private Sub PaintScene(g As System.Drawing.Graphics)
+            Dim bg As BackgroundSettings = Main.Background
+            Using br As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, Math.Max(ClientSize.Width, 1), Math.Max(ClientSize.Height, 1)), bg.TopColor, bg.BottomColor, 90.0F)
+                g.FillRectangle(br, 0, 0, ClientSize.Width, ClientSize.Height)
+            End Using
+            For Each e As Entity In Entities
+                If Not e.Visible Then Continue For
+                e.UpdateBoundingBox(Nothing)
+                If e.BoxMin Is Nothing OrElse e.BoxMin.X > e.BoxMax.X OrElse Math.Abs(e.BoxMax.X - e.BoxMin.X) > 1.0E+30 Then Continue For
+                Dim p1 As Point3D = WorldToScreen(e.BoxMin), p2 As Point3D = WorldToScreen(e.BoxMax)
+                Dim r As New RectangleF(CSng(Math.Min(p1.X, p2.X)), CSng(ClientSize.Height - Math.Max(p1.Y, p2.Y)), CSng(Math.Abs(p2.X - p1.X)), CSng(Math.Abs(p2.Y - p1.Y)))
+                g.FillRectangle(Brushes.Gray, r)
+                g.DrawRectangle(Pens.DimGray, r.X, r.Y, r.Width, r.Height)
+            Next
+            If CoordinateSystemIcon.Visible Then
+                Dim r As Rectangle = CoordinateSystemIcon.GetBounds(Main)
+                Dim c As New System.Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                g.DrawLine(Pens.Red, c.X, c.Y, c.X + r.Width \ 3, c.Y)
+                g.DrawLine(Pens.Green, c.X, c.Y, c.X + r.Width \ 5, c.Y - r.Height \ 5)
+                g.DrawLine(Pens.Blue, c.X, c.Y, c.X, c.Y - r.Height \ 3)
+            End If
+        End Sub
+
+        ''' <summary>The scene of PaintScene cut to an area of the viewport (pixels from the top) and scaled to the asked size.</summary>
+        Friend Function Capture(area As RectangleF, size As Size) As Bitmap
             Dim bmp As New Bitmap(Math.Max(size.Width, 1), Math.Max(size.Height, 1))
-            Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
-                g.Clear(Main.Background.TopColor)
+            Using full As New Bitmap(Math.Max(ClientSize.Width, 1), Math.Max(ClientSize.Height, 1))
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(full)
+                    PaintScene(g)
+                End Using
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
+                    g.DrawImage(full, New Rectangle(0, 0, bmp.Width, bmp.Height), area, GraphicsUnit.Pixel)
+                End Using
             End Using
             Return bmp
         End Function
 
         Public Function RenderToBitmap(scale As Double, a As Boolean, b As Boolean) As Bitmap
-            Return BlankImage(ClientSize)
+            Return Capture(ClientRectangle, New Size(CInt(ClientSize.Width * scale), CInt(ClientSize.Height * scale)))
         End Function
 
         Public Function RenderToBitmap(area As Rectangle, scale As Double, a As Boolean, b As Boolean) As Bitmap
-            Return BlankImage(area.Size)
+            Return Capture(area, New Size(CInt(area.Width * scale), CInt(area.Height * scale)))
         End Function
 
         Public Sub CopyToClipboardRaster(size As Size, a As Boolean, b As Boolean)
-            Clipboard.SetImage(BlankImage(size))
+            Clipboard.SetImage(Capture(ClientRectangle, size))
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            Dim bg As BackgroundSettings = Main.Background
-            Using br As New Drawing2D.LinearGradientBrush(ClientRectangle, bg.TopColor, bg.BottomColor, 90.0F)
-                e.Graphics.FillRectangle(br, ClientRectangle)
-            End Using
+            PaintScene(e.Graphics)
             If ToolBar.Visible Then
                 Dim r As Rectangle = ToolBar.GetBounds(Main)
                 Dim x As Integer = r.X
