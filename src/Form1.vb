@@ -728,7 +728,7 @@ Partial Public Class Form1
     Protected Friend plfsrf_HaveMouse As Boolean
 
     'Für die Kraftpfeile
-    Protected Friend plfsrf_istep As Integer
+    Protected Friend plfsrf_istep As Integer = 1
     Protected Friend plfsrf_VBOForcePoints_Start1 As Integer
     Protected Friend plfsrf_VBOForcePoints_Start2 As Integer
     Protected Friend plfsrf_VBOForcePoints_Start3 As Integer

@@ -1,0 +1,150 @@
+Imports System.IO
+
+''' <summary>
+''' Writes small *.plfsrf files in the layout plfsrf_OpenFile (src/Form1.16.vb) reads: identifier,
+''' 18 header doubles, edge types, workpiece type, 20 matrices, grid sizes, z range, axes, nominal
+''' radii, Int16 heights (x-major) and, for animations, the tool and the frames. With a storage
+''' exponent of 1 a stored height h is read as h + 32768.
+''' </summary>
+Public Module PlfsrfFiles
+
+    Public Const DeformationFactor As Double = 5
+    Public Const MinZ As Double = -20, MaxZ As Double = 10
+    Public Const Drehzahl As Double = 3000, Zustellung As Double = -0.5, Vorschub As Double = 0.2
+
+    ''' <summary>Static face milling: X 0..70 (8 values), Y 0..30 (4 values), height at (i, j) = 1000 * (4i + j).
+    ''' The counts are multiples of 4, so the file also opens at 1/2 and 1/4 resolution.</summary>
+    Public ReadOnly MillX As Single() = {0, 10, 20, 30, 40, 50, 60, 70}
+    Public ReadOnly MillY As Single() = {0, 10, 20, 30}
+
+    Public Function MillHeight(i As Integer, j As Integer) As Integer
+        Return 1000 * (i * MillY.Length + j)
+    End Function
+
+    ''' <summary>Outer turning: X 0..30 (4 axial positions), 12 angles 30° apart, radius 20.</summary>
+    Public ReadOnly TurnX As Single() = {0, 10, 20, 30}
+    Public Const TurnAngles As Integer = 12
+    Public Const TurnRadius As Single = 20
+    Public Const TurnFrames As Integer = 3
+
+    ''' <summary>Height that frame f cuts into the axial row f + 1 (all angles).</summary>
+    Public Function TurnCut(f As Integer) As Integer
+        Return 10000 * (f + 1)
+    End Function
+
+    ''' <summary>Forces of frame f: tool Fx, Fy, Fz, Mx, My, Mz, then the edge point and three force end points.</summary>
+    Public Function TurnForces(f As Integer) As Single()
+        Dim b As Single = 0.1F * f
+        Return New Single() {1 + f, 2 + f, 3 + f, 0.5F, 0.6F, 0.7F,
+                             0, TurnRadius, 0, 1 + b, TurnRadius, 0, 0, TurnRadius + 2 + b, 0, 0, TurnRadius, 3 + b}
+    End Function
+
+    ''' <summary>Facing: radii 10..40 (4 values), 12 angles, height at (i, j) = 1000 * (12i + j).</summary>
+    Public ReadOnly FaceR As Single() = {10, 20, 30, 40}
+
+    Public Function FaceHeight(i As Integer, j As Integer) As Integer
+        Return 1000 * (i * TurnAngles + j)
+    End Function
+
+    Public Function Angles() As Single()
+        Dim a(TurnAngles - 1) As Single
+        For j = 0 To TurnAngles - 1
+            a(j) = CSng(j * 2 * Math.PI / TurnAngles)
+        Next
+        Return a
+    End Function
+
+    Public Sub WriteMilling(sFile As String, Optional colorExponent As Double = 1)
+        Using bw As New BinaryWriter(File.Create(sFile))
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.1.1.0", colorExponent, MillX, MillY, New Single(MillX.Length - 1) {}, AddressOf MillHeight, Nothing)
+        End Using
+    End Sub
+
+    Public Sub WriteFacing(sFile As String)
+        Using bw As New BinaryWriter(File.Create(sFile))
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.1.0", 1, FaceR, Angles(), New Single(FaceR.Length - 1) {}, AddressOf FaceHeight, Nothing)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Outer turning with forces and FRF data. Frame f cuts row f + 1 as one run of 12 angle values
+    ''' (x, -1, y, -12 advances the angle). The tool has one edge of three points. The stored grid is
+    ''' the state after the last frame.
+    ''' </summary>
+    Public Sub WriteTurning(sFile As String)
+        Using bw As New BinaryWriter(File.Create(sFile))
+            Dim zSoll(TurnX.Length - 1) As Single
+            For i = 0 To zSoll.Length - 1
+                zSoll(i) = TurnRadius
+            Next
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.2.2", 1, TurnX, Angles(), zSoll,
+                         Function(i, j) If(i >= 1 And i <= TurnFrames, TurnCut(i - 1), 0), {10.0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 20.0, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+            bw.Write(TurnFrames)
+            bw.Write(CShort(1))
+            bw.Write(CShort(3))
+            For Each p In {New Single() {0, TurnRadius, 0}, New Single() {2, TurnRadius + 2, 0}, New Single() {-2, TurnRadius + 2, 0}}
+                bw.Write(p(0)) : bw.Write(p(1)) : bw.Write(p(2))
+            Next
+            For f = 0 To TurnFrames - 1
+                bw.Write(CSng(0.1 * f))
+                For m = 0 To 1
+                    bw.Write(1.0F) : bw.Write(0.0F) : bw.Write(0.0F)
+                    bw.Write(0.0F) : bw.Write(1.0F) : bw.Write(0.0F)
+                    bw.Write(0.0F) : bw.Write(0.0F) : bw.Write(1.0F)
+                Next
+                For m = 0 To 1
+                    bw.Write(TurnX(f + 1)) : bw.Write(TurnRadius) : bw.Write(0.0F)
+                Next
+                For Each v In TurnForces(f)
+                    bw.Write(v)
+                Next
+                bw.Write(4 + TurnAngles)
+                bw.Write(CShort(0)) : bw.Write(CShort(-1)) : bw.Write(CShort(f + 1)) : bw.Write(CShort(-TurnAngles))
+                For j = 0 To TurnAngles - 1
+                    bw.Write(CShort(TurnCut(f) - 32768))
+                Next
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Everything up to the end of the height grid; frq holds FRF rows of 13 values (frequency and 12 parts) for matrix 12.</summary>
+    Private Sub WriteSurface(bw As BinaryWriter, sKennung As String, colorExponent As Double, x As Single(), y As Single(), zSoll As Single(),
+                             height As Func(Of Integer, Integer, Integer), frf As Double())
+        bw.Write(sKennung)
+        bw.Write(18)
+        bw.Write(DeformationFactor) : bw.Write(colorExponent)
+        For Each d In {0.0, 100.0, 10.0, 0.0, 1.0, 0.1}
+            bw.Write(d)
+        Next
+        For n = 1 To 10
+            bw.Write(0.0)
+        Next
+        bw.Write(CByte(1)) : bw.Write("Schneide")
+        bw.Write("Werkstueck")
+        For m = 1 To 20
+            Dim v As Double() = {}
+            If m = 3 Then v = {Drehzahl, Zustellung, Vorschub}
+            If m = 4 Then v = {0, 0, 0, 0, 0, 0, 0, 100, 10}
+            If m = 12 AndAlso frf IsNot Nothing Then v = frf
+            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, 13, If(v.Length > 0, 1, 0))))
+            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, v.Length \ 13, If(v.Length > 0, 1, 0))))
+            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, 1, v.Length)))
+            For Each d In v
+                bw.Write(d)
+            Next
+        Next
+        bw.Write(x.Length - 1) : bw.Write(y.Length - 1) : bw.Write(x.Length * y.Length - 1)
+        bw.Write(MinZ) : bw.Write(MaxZ) : bw.Write(1.0)
+        For Each a In {x, y, zSoll}
+            For Each s In a
+                bw.Write(s)
+            Next
+        Next
+        For i = 0 To x.Length - 1
+            For j = 0 To y.Length - 1
+                bw.Write(CShort(height(i, j) - 32768))
+            Next
+        Next
+    End Sub
+
+End Module
