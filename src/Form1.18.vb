@@ -792,12 +792,12 @@ Partial Public Class Form1
         iCopyStart_Walls = iWallsStart * 4
         iCopyLength_Walls = (iWallsEnd - iWallsStart) * 4
 
-        iCopyLength_Surface = (plfsrf_Y_TH.Length - 1) * 4
+        iCopyLength_Surface = plfsrf_Y_TH.Length * 4
         ' Each marked row is copied into plfsrf_VBOVertexData_CopyArray, and its range is then
         ' handed to the VBO. The copy array is overwritten for every row.
         For ix = 0 To plfsrf_X_X.Length - 1
             If bPart_of_Form(ix) Then
-                iCopyStart_Surface = ix * (plfsrf_Y_TH.Length - 1) * 4
+                iCopyStart_Surface = ix * plfsrf_Y_TH.Length * 4
                 Array.Copy(plfsrf_VBOVertexData, iCopyStart_Surface, plfsrf_VBOVertexData_CopyArray, 0, iCopyLength_Surface)
                 plfsrf_VBO.Assign_New_SubData_Surface(iCopyStart_Surface, iCopyLength_Surface)
             End If

@@ -909,14 +909,14 @@ Partial Public Class Form1
         act_num_8 = psz1 * 4
         act_num_9 = (psz2 - psz1) * 4
 
-        act_num_2 = (UBound(plfsrf_Y_TH) - 0) * 4
+        act_num_2 = (UBound(plfsrf_Y_TH) + 1) * 4
 
         '***************************************************** ANFANG: Animations-Frames transferieren
 
         'von maxe bis mina zeichnen
         For aq = 0 To plfsrf_X_X.Length - 1
             If bSpalte_used(aq) = True Then
-                act_num_1 = aq * (UBound(plfsrf_Y_TH) - 0) * 4
+                act_num_1 = aq * (UBound(plfsrf_Y_TH) + 1) * 4
                 System.Array.Copy(plfsrf_VBOVertexData, act_num_1, plfsrf_VBOVertexData_CopyArray, 0, act_num_2)
                 plfsrf_VBO.Assign_New_SubData_Surface(act_num_1, act_num_2)
             End If

@@ -257,7 +257,7 @@ Partial Public Class Form1
             plfsrf_VBOForces(k + 1) = by
             plfsrf_VBOForces(k + 2) = bz
             plfsrf_VBOForces(k + 3) = bx
-            plfsrf_VBOForces(k + 4) = by + ForcesList(iListe + 1 + 6)    ' zeigt eine Kraft Richtung Schnitt positiv
+            plfsrf_VBOForces(k + 4) = by + ForcesList(iListe + 1 + 3)    ' zeigt eine Kraft Richtung Schnitt positiv
             plfsrf_VBOForces(k + 5) = bz
 
         End If
@@ -310,7 +310,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(k + 4) = cy + by
                 plfsrf_VBOForces(k + 5) = cz + bz
 
-                If Math.Abs(ForcesList(iListe + 0 + 3) - ForcesList(iListe + 0)) > 0.01 Or Math.Abs(ForcesList(iListe + 1 + 3) - ForcesList(iListe + 1)) > 0.01 Or Math.Abs(ForcesList(iListe + 2 + 3) - ForcesList(iListe + 2)) > 0.01 Then
+                If Math.Abs(ForcesList(iListe + 0 + 6) - ForcesList(iListe + 0)) > 0.01 Or Math.Abs(ForcesList(iListe + 1 + 6) - ForcesList(iListe + 1)) > 0.01 Or Math.Abs(ForcesList(iListe + 2 + 6) - ForcesList(iListe + 2)) > 0.01 Then
 
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 4))
@@ -422,7 +422,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(k + 4) = cy + by
                 plfsrf_VBOForces(k + 5) = cz + bz
 
-                If Math.Abs(ForcesList(iListe + 0 + 3) - ForcesList(iListe + 0)) > 0.01 Or Math.Abs(ForcesList(iListe + 1 + 3) - ForcesList(iListe + 1)) > 0.01 Or Math.Abs(ForcesList(iListe + 2 + 3) - ForcesList(iListe + 2)) > 0.01 Then
+                If Math.Abs(ForcesList(iListe + 0 + 9) - ForcesList(iListe + 0)) > 0.01 Or Math.Abs(ForcesList(iListe + 1 + 9) - ForcesList(iListe + 1)) > 0.01 Or Math.Abs(ForcesList(iListe + 2 + 9) - ForcesList(iListe + 2)) > 0.01 Then
 
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 4))
@@ -681,7 +681,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(k + 4) = y2 + by
                 plfsrf_VBOForces(k + 5) = z2 + bz
 
-                If Math.Abs(ForcesList(iListBuildIndex + 0 + 3) - ForcesList(iListBuildIndex + 0)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 1 + 3) - ForcesList(iListBuildIndex + 1)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 2 + 3) - ForcesList(iListBuildIndex + 2)) > 0.01 Then
+                If Math.Abs(ForcesList(iListBuildIndex + 0 + 6) - ForcesList(iListBuildIndex + 0)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 1 + 6) - ForcesList(iListBuildIndex + 1)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 2 + 6) - ForcesList(iListBuildIndex + 2)) > 0.01 Then
 
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 4))
@@ -746,7 +746,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(k + 4) = y2 + by
                 plfsrf_VBOForces(k + 5) = z2 + bz
 
-                If Math.Abs(ForcesList(iListBuildIndex + 0 + 3) - ForcesList(iListBuildIndex + 0)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 1 + 3) - ForcesList(iListBuildIndex + 1)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 2 + 3) - ForcesList(iListBuildIndex + 2)) > 0.01 Then
+                If Math.Abs(ForcesList(iListBuildIndex + 0 + 9) - ForcesList(iListBuildIndex + 0)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 1 + 9) - ForcesList(iListBuildIndex + 1)) > 0.01 Or Math.Abs(ForcesList(iListBuildIndex + 2 + 9) - ForcesList(iListBuildIndex + 2)) > 0.01 Then
 
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(k + 4))

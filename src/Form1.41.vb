@@ -181,7 +181,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(i1 + 4) = CSng(dy + fy)
                 plfsrf_VBOForces(i1 + 3) = CSng(dz + fz)
 
-                If Abs(ref(iIndex + 3) - ref(iIndex + 0)) > 0.01 Or Abs(ref(iIndex + 4) - ref(iIndex + 1)) > 0.01 Or Abs(ref(iIndex + 5) - ref(iIndex + 2)) > 0.01 Then
+                If Abs(ref(iIndex + 6) - ref(iIndex + 0)) > 0.01 Or Abs(ref(iIndex + 7) - ref(iIndex + 1)) > 0.01 Or Abs(ref(iIndex + 8) - ref(iIndex + 2)) > 0.01 Then
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 4))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 5))
@@ -244,7 +244,7 @@ Partial Public Class Form1
                 plfsrf_VBOForces(i1 + 4) = CSng(dy + fy)
                 plfsrf_VBOForces(i1 + 3) = CSng(dz + fz)
 
-                If Abs(ref(iIndex + 3) - ref(iIndex + 0)) > 0.01 Or Abs(ref(iIndex + 4) - ref(iIndex + 1)) > 0.01 Or Abs(ref(iIndex + 5) - ref(iIndex + 2)) > 0.01 Then
+                If Abs(ref(iIndex + 9) - ref(iIndex + 0)) > 0.01 Or Abs(ref(iIndex + 10) - ref(iIndex + 1)) > 0.01 Or Abs(ref(iIndex + 11) - ref(iIndex + 2)) > 0.01 Then
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 3))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 4))
                     plfsrf_VBOForcePoints.Add(plfsrf_VBOForces(i1 + 5))

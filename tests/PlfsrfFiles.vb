@@ -12,7 +12,7 @@ Public Module PlfsrfFiles
     Public Const MinZ As Double = -20, MaxZ As Double = 10
     Public Const Drehzahl As Double = 3000, Zustellung As Double = -0.5, Vorschub As Double = 0.2
 
-    ''' <summary>Static face milling: X 0..70 (8 values), Y 0..30 (4 values), height at (i, j) = 1000 * (4i + j).
+    ''' <summary>Face milling: X 0..70 (8 values), Y 0..30 (4 values), height at (i, j) = 1000 * (4i + j).
     ''' The counts are multiples of 4, so the file also opens at 1/2 and 1/4 resolution.</summary>
     Public ReadOnly MillX As Single() = {0, 10, 20, 30, 40, 50, 60, 70}
     Public ReadOnly MillY As Single() = {0, 10, 20, 30}
@@ -25,18 +25,21 @@ Public Module PlfsrfFiles
     Public ReadOnly TurnX As Single() = {0, 10, 20, 30}
     Public Const TurnAngles As Integer = 12
     Public Const TurnRadius As Single = 20
-    Public Const TurnFrames As Integer = 3
+    Public Const Frames As Integer = 3
 
-    ''' <summary>Height that frame f cuts into the axial row f + 1 (all angles).</summary>
-    Public Function TurnCut(f As Integer) As Integer
+    ''' <summary>Height that frame f cuts into row f + 1 (at x = 10 (f + 1)).</summary>
+    Public Function Cut(f As Integer) As Integer
         Return 10000 * (f + 1)
     End Function
 
-    ''' <summary>Forces of frame f: tool Fx, Fy, Fz, Mx, My, Mz, then the edge point and three force end points.</summary>
-    Public Function TurnForces(f As Integer) As Single()
-        Dim b As Single = 0.1F * f
-        Return New Single() {1 + f, 2 + f, 3 + f, 0.5F, 0.6F, 0.7F,
-                             0, TurnRadius, 0, 1 + b, TurnRadius, 0, 0, TurnRadius + 2 + b, 0, 0, TurnRadius, 3 + b}
+    ''' <summary>
+    ''' Forces of frame f: tool force (1 + f, 2 + f, 3 + f) and moment (0.5, 0.6, 0.7) + f, then the
+    ''' edge point (0, 20, 0) and the end points of its three force components (0.1 f, 0, 0),
+    ''' (0, 2, 0) and (0, 0, 3). In frame 0 the first component is zero.
+    ''' </summary>
+    Public Function Forces(f As Integer) As Single()
+        Return New Single() {1 + f, 2 + f, 3 + f, 0.5F + f, 0.6F + f, 0.7F + f,
+                             0, TurnRadius, 0, 0.1F * f, TurnRadius, 0, 0, TurnRadius + 2, 0, 0, TurnRadius, 3}
     End Function
 
     ''' <summary>Facing: radii 10..40 (4 values), 12 angles, height at (i, j) = 1000 * (12i + j).</summary>
@@ -54,22 +57,23 @@ Public Module PlfsrfFiles
         Return a
     End Function
 
-    Public Sub WriteMilling(sFile As String, Optional colorExponent As Double = 1)
+    ''' <summary>Static face milling; with bForces the same grid animated with forces (frames as in WriteTurning).</summary>
+    Public Sub WriteMilling(sFile As String, Optional bForces As Boolean = False)
         Using bw As New BinaryWriter(File.Create(sFile))
-            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.1.1.0", colorExponent, MillX, MillY, New Single(MillX.Length - 1) {}, AddressOf MillHeight, Nothing)
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.1.1." & If(bForces, "2", "0"), MillX, MillY, New Single(MillX.Length - 1) {}, AddressOf MillHeight, Nothing)
+            If bForces Then WriteFrames(bw, MillY.Length)
         End Using
     End Sub
 
     Public Sub WriteFacing(sFile As String)
         Using bw As New BinaryWriter(File.Create(sFile))
-            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.1.0", 1, FaceR, Angles(), New Single(FaceR.Length - 1) {}, AddressOf FaceHeight, Nothing)
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.1.0", FaceR, Angles(), New Single(FaceR.Length - 1) {}, AddressOf FaceHeight, Nothing)
         End Using
     End Sub
 
     ''' <summary>
-    ''' Outer turning with forces and FRF data. Frame f cuts row f + 1 as one run of 12 angle values
-    ''' (x, -1, y, -12 advances the angle). The tool has one edge of three points. The stored grid is
-    ''' the state after the last frame.
+    ''' Outer turning with forces and two FRF rows (10 Hz: GXX 1, 20 Hz: GXX 2). The stored grid is
+    ''' the state after the last frame: rows 1 to 3 cut.
     ''' </summary>
     Public Sub WriteTurning(sFile As String)
         Using bw As New BinaryWriter(File.Create(sFile))
@@ -77,43 +81,50 @@ Public Module PlfsrfFiles
             For i = 0 To zSoll.Length - 1
                 zSoll(i) = TurnRadius
             Next
-            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.2.2", 1, TurnX, Angles(), zSoll,
-                         Function(i, j) If(i >= 1 And i <= TurnFrames, TurnCut(i - 1), 0), {10.0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 20.0, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0})
-            bw.Write(TurnFrames)
-            bw.Write(CShort(1))
-            bw.Write(CShort(3))
-            For Each p In {New Single() {0, TurnRadius, 0}, New Single() {2, TurnRadius + 2, 0}, New Single() {-2, TurnRadius + 2, 0}}
-                bw.Write(p(0)) : bw.Write(p(1)) : bw.Write(p(2))
-            Next
-            For f = 0 To TurnFrames - 1
-                bw.Write(CSng(0.1 * f))
-                For m = 0 To 1
-                    bw.Write(1.0F) : bw.Write(0.0F) : bw.Write(0.0F)
-                    bw.Write(0.0F) : bw.Write(1.0F) : bw.Write(0.0F)
-                    bw.Write(0.0F) : bw.Write(0.0F) : bw.Write(1.0F)
-                Next
-                For m = 0 To 1
-                    bw.Write(TurnX(f + 1)) : bw.Write(TurnRadius) : bw.Write(0.0F)
-                Next
-                For Each v In TurnForces(f)
-                    bw.Write(v)
-                Next
-                bw.Write(4 + TurnAngles)
-                bw.Write(CShort(0)) : bw.Write(CShort(-1)) : bw.Write(CShort(f + 1)) : bw.Write(CShort(-TurnAngles))
-                For j = 0 To TurnAngles - 1
-                    bw.Write(CShort(TurnCut(f) - 32768))
-                Next
-            Next
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.2.2", TurnX, Angles(), zSoll, Function(i, j) If(i >= 1, Cut(i - 1), 0),
+                         {10.0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 20.0, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+            WriteFrames(bw, TurnAngles)
         End Using
     End Sub
 
-    ''' <summary>Everything up to the end of the height grid; frq holds FRF rows of 13 values (frequency and 12 parts) for matrix 12.</summary>
-    Private Sub WriteSurface(bw As BinaryWriter, sKennung As String, colorExponent As Double, x As Single(), y As Single(), zSoll As Single(),
+    ''' <summary>
+    ''' Three frames 0.1 s apart. The tool has one edge of three points. In frame f the nominal tool
+    ''' sits at x = 10 (f + 1), the actual one 0.002 lower in y, and the frame cuts row f + 1 with
+    ''' one run of nY heights (x, -1, y, -nY advances the first index).
+    ''' </summary>
+    Private Sub WriteFrames(bw As BinaryWriter, nY As Integer)
+        bw.Write(Frames)
+        bw.Write(CShort(1))
+        bw.Write(CShort(3))
+        For Each p In {New Single() {0, TurnRadius, 0}, New Single() {2, TurnRadius + 2, 0}, New Single() {-2, TurnRadius + 2, 0}}
+            bw.Write(p(0)) : bw.Write(p(1)) : bw.Write(p(2))
+        Next
+        For f = 0 To Frames - 1
+            bw.Write(CSng(0.1 * f))
+            For m = 0 To 1
+                bw.Write(1.0F) : bw.Write(0.0F) : bw.Write(0.0F)
+                bw.Write(0.0F) : bw.Write(1.0F) : bw.Write(0.0F)
+                bw.Write(0.0F) : bw.Write(0.0F) : bw.Write(1.0F)
+            Next
+            bw.Write(10.0F * (f + 1)) : bw.Write(0.0F) : bw.Write(0.0F)
+            bw.Write(10.0F * (f + 1)) : bw.Write(-0.002F) : bw.Write(0.0F)
+            For Each v In Forces(f)
+                bw.Write(v)
+            Next
+            bw.Write(4 + nY)
+            bw.Write(CShort(0)) : bw.Write(CShort(-1)) : bw.Write(CShort(f + 1)) : bw.Write(CShort(-nY))
+            For j = 0 To nY - 1
+                bw.Write(CShort(Cut(f) - 32768))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Everything up to the end of the height grid; frf holds FRF rows of 13 values (frequency and 12 parts) for matrix 12.</summary>
+    Private Sub WriteSurface(bw As BinaryWriter, sKennung As String, x As Single(), y As Single(), zSoll As Single(),
                              height As Func(Of Integer, Integer, Integer), frf As Double())
         bw.Write(sKennung)
         bw.Write(18)
-        bw.Write(DeformationFactor) : bw.Write(colorExponent)
-        For Each d In {0.0, 100.0, 10.0, 0.0, 1.0, 0.1}
+        For Each d In {DeformationFactor, 1.0, 0.0, 100.0, 10.0, 0.0, 1.0, 0.1}
             bw.Write(d)
         Next
         For n = 1 To 10
@@ -123,12 +134,13 @@ Public Module PlfsrfFiles
         bw.Write("Werkstueck")
         For m = 1 To 20
             Dim v As Double() = {}
-            If m = 3 Then v = {Drehzahl, Zustellung, Vorschub}
-            If m = 4 Then v = {0, 0, 0, 0, 0, 0, 0, 100, 10}
-            If m = 12 AndAlso frf IsNot Nothing Then v = frf
-            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, 13, If(v.Length > 0, 1, 0))))
-            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, v.Length \ 13, If(v.Length > 0, 1, 0))))
-            bw.Write(CShort(If(m = 12 AndAlso frf IsNot Nothing, 1, v.Length)))
+            Dim dims As Short() = {0, 0, 0}
+            If m = 3 Then v = {Drehzahl, Zustellung, Vorschub} : dims = {1, 1, 3}
+            If m = 4 Then v = {0, 0, 0, 0, 0, 0, 0, 100, 10} : dims = {1, 1, 9}
+            If m = 12 AndAlso frf IsNot Nothing Then v = frf : dims = {13, CShort(frf.Length \ 13), 1}
+            For Each d In dims
+                bw.Write(d)
+            Next
             For Each d In v
                 bw.Write(d)
             Next
@@ -145,6 +157,11 @@ Public Module PlfsrfFiles
                 bw.Write(CShort(height(i, j) - 32768))
             Next
         Next
+    End Sub
+
+    ''' <summary>Raises a mouse event of a control with the left button, as the user's mouse does.</summary>
+    Public Sub Mouse(c As Control, sEvent As String, x As Integer, y As Integer)
+        c.GetType().GetMethod(sEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
 End Module

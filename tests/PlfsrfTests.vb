@@ -36,4 +36,122 @@ Public Class PlfsrfTests
         Assert.False(Panel.CB_Switch.Visible)
     End Sub
 
+    <Fact>
+    Public Sub TurnedSurfaceOpensOnLastFrameAndCutViewsChangeTheSurface()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        Assert.Equal(Form1.eplfsrfVerfahren.Aussendrehen, f.plfsrf_Verfahren)
+        Assert.True(f.plfsrf_isForces)
+        Assert.Equal(PlfsrfFiles.Frames, f.plfsrf_Frames.Length)
+        Assert.True(f.plfsrf_bAnimationControl)
+        Assert.Equal("2 / 2", Panel.LB_Frames.Text)
+        ' After the last frame rows 1 to 3 are cut.
+        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * PlfsrfFiles.TurnAngles + 5))
+        ' Overview (menu entry checked: switches the panel), then the half-cut view: 5 of 12 angle steps.
+        f.TSM_plfsrf_Overview.PerformClick()
+        Assert.False(f.plfsrf_bAnimationControl)
+        Assert.True(Panel.CB_Schnitt1.Visible)
+        Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
+        Panel.CB_Schnitt1.PerformClick()
+        Assert.Equal(3 * 5, f.plfsrf_iQuadsWithoutWalls)
+        Panel.CB_KeinSchnitt.PerformClick()
+        Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
+    End Sub
+
+    <Fact>
+    Public Sub FlattenButtonReopensTheTurnedSurfaceFlatAndBack()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        f.TSM_plfsrf_Overview.PerformClick()
+        Panel.CB_Flatten.PerformClick()
+        ' Shown as milling: X is the angle as arc length at radius 20, Y the axial position.
+        Assert.True(f.plfsrf_bFlattenSurface)
+        Assert.Equal(Form1.eplfsrfVerfahren.Planfraesen, f.plfsrf_Verfahren)
+        Assert.Equal(PlfsrfFiles.TurnAngles, f.plfsrf_X_X.Length)
+        Assert.Equal(PlfsrfFiles.TurnX.Length, f.plfsrf_Y_TH.Length)
+        ' The angles are shifted by half their span (165°) before they become arc lengths.
+        Assert.Equal((360 - 30 - 165) * 20 * 2 * Math.PI / 360, f.plfsrf_X_X(1), 3)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(1 * PlfsrfFiles.TurnX.Length + 2))
+        Assert.True(Panel.Visible And Panel.CB_Flatten.Visible)
+        Panel.CB_Flatten.PerformClick()
+        Assert.False(f.plfsrf_bFlattenSurface)
+        Assert.Equal(Form1.eplfsrfVerfahren.Aussendrehen, f.plfsrf_Verfahren)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingARectangleInThePanelCropsTheMilledSurface()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteMilling)
+        Assert.Equal(7 * 3, f.plfsrf_iQuadsWithoutWalls)
+        ' The upper left quarter of the preview (y grows upwards): x 0..30 and y 20..30.
+        Dim pb As PictureBox = Panel.PictureBox1
+        PlfsrfFiles.Mouse(pb, "OnMouseDown", 0, 0)
+        PlfsrfFiles.Mouse(pb, "OnMouseMove", pb.ClientSize.Width \ 2, pb.ClientSize.Height \ 2)
+        PlfsrfFiles.Mouse(pb, "OnMouseUp", pb.ClientSize.Width \ 2, pb.ClientSize.Height \ 2)
+        Assert.Equal(3 * 1, f.plfsrf_iQuadsWithoutWalls)
+        Assert.Equal(20.0F, f.plfsrf_VBOVertexData(0).y)
+        Panel.CB_Viereckvoll.PerformClick()
+        Assert.Equal(7 * 3, f.plfsrf_iQuadsWithoutWalls)
+        Panel.CB_ViereckSchnitt.PerformClick()
+        Assert.Equal(3 * 1, f.plfsrf_iQuadsWithoutWalls)
+    End Sub
+
+    <Fact>
+    Public Sub FacedSurfaceOpensWithRulersOnTheFace()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteFacing)
+        Assert.Equal(Form1.eplfsrfVerfahren.Plandrehen, f.plfsrf_Verfahren)
+        Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
+        Assert.Equal(80.0, f.plfsrf_Aussendurchmesser)
+        Assert.Equal(0.0F, f.plfsrf_VBOScale1(2))
+        Assert.True(Panel.CB_Schnitt2.Visible)
+        Panel.CB_Schnitt2.PerformClick()
+        Assert.Equal(3 * 7, f.plfsrf_iQuadsWithoutWalls)
+    End Sub
+
+    <Fact>
+    Public Sub PlayingTheAnimationCutsFrameByFrameAndMovesToolAndForces()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        Dim n As Integer = PlfsrfFiles.TurnAngles
+        f.VP.ToolBar.Buttons(4).PerformClick()
+        Assert.Equal("0 / 2", Panel.LB_Frames.Text)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(0)), f.plfsrf_Z_DR(1 * n + 3))
+        Assert.Equal(0.0F, f.plfsrf_Z_DR(2 * n + 3))
+        f.VP.ToolBar.Buttons(5).PerformClick()
+        f.renlania_TimerTick()
+        f.renlania_TimerTick()
+        Assert.Equal("1 / 2", Panel.LB_Frames.Text)
+        Assert.Equal(Format(0.1F, "0.000") & " s / " & Format(0.2F, "0.000") & " s", Panel.LB_Time.Text)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * n + 3))
+        ' Nominal tool outline (after the axis segment) and force base point at the frame's position x = 20.
+        Assert.Equal(20.0F, f.plfsrf_VBOUndeformedLines(6 + 2))
+        Assert.Equal(20.0F, f.plfsrf_VBOForces(2))
+        ' Actual radius 20 - 0.002, its deviation scaled by the deformation factor 5.
+        Assert.Equal(20 - 0.002 * 5, f.plfsrf_VBODeformedLines(1), 3)
+        f.renlania_TimerTick()
+        f.renlania_TimerTick()
+        Assert.False(f.plfall_AnimationRunning)
+        Assert.False(f.VP.ToolBar.Buttons(5).Pushed)
+    End Sub
+
+    <Fact>
+    Public Sub EdgeForceMarkersFollowTheirOwnComponent()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        If Not f.plfsrf_CuttingForcesOnEdges Then f.TSM_plfsrf_CuttingForcesOnEdges.PerformClick()
+        ' Frame 0: the first component is zero, the second and third are not.
+        f.VP.ToolBar.Buttons(4).PerformClick()
+        Assert.Equal(0, f.plfsrf_VBOForcePoints_Ende1 - f.plfsrf_VBOForcePoints_Start1)
+        Assert.Equal(3, f.plfsrf_VBOForcePoints_Ende2 - f.plfsrf_VBOForcePoints_Start2)
+        Assert.Equal(3, f.plfsrf_VBOForcePoints_Ende3 - f.plfsrf_VBOForcePoints_Start3)
+    End Sub
+
+    <Fact>
+    Public Sub MillingToolMomentsAndEdgeForceMarkers()
+        Dim f As Form1 = OpenFile(Sub(s) PlfsrfFiles.WriteMilling(s, True))
+        If Not f.plfsrf_CuttingForcesOnEdges Then f.TSM_plfsrf_CuttingForcesOnEdges.PerformClick()
+        If Not f.plfsrf_CuttingMomentsOnTool Then f.TSM_plfsrf_CuttingMomentsOnTool.PerformClick()
+        ' Last frame: My = 2.6 drawn along Y from the tool point (y = -0.002); the Y line is the second block.
+        Assert.Equal(-0.002 + 2.6, f.plfsrf_VBOForces(12 + 4), 4)
+        f.VP.ToolBar.Buttons(4).PerformClick()
+        Assert.Equal(3, f.plfsrf_VBOForcePoints_Ende1 - f.plfsrf_VBOForcePoints_Start1)
+        Assert.Equal(6, f.plfsrf_VBOForcePoints_Ende2 - f.plfsrf_VBOForcePoints_Start2)
+        Assert.Equal(6, f.plfsrf_VBOForcePoints_Ende3 - f.plfsrf_VBOForcePoints_Start3)
+    End Sub
+
 End Class
