@@ -554,10 +554,10 @@ Partial Public Class Form1
         Me.Text = synoBex
         Dim bWriteIsPossible As Boolean = True
         Try
-            ' FileMode.Create truncates an existing file to zero length, and the writer for the
-            ' display mode then rewrites it. If the file cannot be opened or the path is empty,
-            ' Save As runs instead and nothing else here happens.
-            Using writer As New BinaryWriter(File.Open(plfall_sModelFile, FileMode.Create))
+            ' Only checks that the file can be written; it is not truncated, because Write_plfsrf
+            ' reads header and body back from it. If the file cannot be opened or the path is
+            ' empty, Save As runs instead and nothing else here happens.
+            Using writer As New BinaryWriter(File.Open(plfall_sModelFile, FileMode.OpenOrCreate))
             End Using
         Catch ex As Exception
             bWriteIsPossible = False

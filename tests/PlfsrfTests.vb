@@ -154,4 +154,17 @@ Public Class PlfsrfTests
         Assert.Equal(6, f.plfsrf_VBOForcePoints_Ende3 - f.plfsrf_VBOForcePoints_Start3)
     End Sub
 
+    <Fact>
+    Public Sub SaveKeepsTheSurfaceAndWritesTheNewDeformationFactor()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        Dim sFile As String = f.plfall_sModelFile
+        f.VP.ToolBar.Buttons(9).PerformClick()
+        Assert.Equal(PlfsrfFiles.DeformationFactor + 1, f.plfsrf_iDeformationFactor)
+        f.TSMSide_Save.PerformClick()
+        f = App.Open(sFile)
+        Assert.Equal(PlfsrfFiles.DeformationFactor + 1, f.plfsrf_iDeformationFactor)
+        Assert.Equal(PlfsrfFiles.Frames, f.plfsrf_Frames.Length)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(2)), f.plfsrf_Z_DR(3 * PlfsrfFiles.TurnAngles))
+    End Sub
+
 End Class
