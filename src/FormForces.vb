@@ -353,9 +353,9 @@ Public Class FormForces
     End If
     ' The loop walks the stored range plfsrf_iFramestart to plfsrf_iFrameEnde, while VisibleFrames
     ' comes from the parameters. Every caller shown sets both to the same range. Stopping at
-    ' plfsrf_iFrameEnde - VisibleFrames keeps iframe + VisibleFrames - 1 and the midpoint index
-    ' inside the array.
-    For iframe As Integer = plfsrf_iFramestart To plfsrf_iFrameEnde - VisibleFrames Step VisibleFrames
+    ' plfsrf_iFrameEnde - VisibleFrames + 1 keeps iframe + VisibleFrames - 1 and the midpoint
+    ' index inside the array, and a bucket ending on the last frame is still drawn.
+    For iframe As Integer = plfsrf_iFramestart To plfsrf_iFrameEnde - VisibleFrames + 1 Step VisibleFrames
 
       Dim X1, Y1, Z1, X2, Y2, Z2, X3, Y3, Z3, X4, Y4, Z4 As Double
       Dim dFkX, dFkY, dFkZ As Double
@@ -1541,7 +1541,6 @@ Public Class FormForces
   ''' </summary>
   Sub Kraftwerte_Zwischenablage()
 
-    MsgBox("fff")
     Dim outputstring As String = ""
     Dim kraftskalierung As Double
 

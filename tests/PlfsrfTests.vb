@@ -167,4 +167,57 @@ Public Class PlfsrfTests
         Assert.Equal(CSng(PlfsrfFiles.Cut(2)), f.plfsrf_Z_DR(3 * PlfsrfFiles.TurnAngles))
     End Sub
 
+    <Fact>
+    Public Sub ForcesChartPlotsTheFramesAndItsTimeCursorSetsTheFrame()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        f.TSM_plfsrf_Forces.PerformClick()
+        Dim ff As FormForces = Global.synoBex.My.MyProject.Forms.FormForces
+        Dim c = ff.ChartForces
+        Assert.True(ff.Visible)
+        ' FC, FN, FP of every frame, scaled by 100 (matrix 4).
+        Assert.Equal("FN", c.Series(1).Name)
+        Assert.Equal(PlfsrfFiles.Frames, c.Series(1).Points.Count)
+        For i = 0 To PlfsrfFiles.Frames - 1
+            Assert.Equal(0.1 * i, c.Series(1).Points(i).XValue, 4)
+            Assert.Equal(PlfsrfFiles.Forces(i)(1) * 100.0, c.Series(1).Points(i).YValues(0), 3)
+        Next
+        ' Dragging the time cursor to 0.1 s shows frame 1 in the viewport.
+        Dim x As Integer = CInt(c.ChartAreas(0).AxisX.ValueToPixelPosition(0.1))
+        PlfsrfFiles.Mouse(c, "OnMouseDown", x, 100)
+        PlfsrfFiles.Mouse(c, "OnMouseMove", x, 100)
+        PlfsrfFiles.Mouse(c, "OnMouseUp", x, 100)
+        Assert.Equal("1 / 2", ff.LB_Frame.Text)
+        Assert.Equal(1, f.plfsrf_iFrameNumber)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * PlfsrfFiles.TurnAngles))
+        Assert.Equal(0.0F, f.plfsrf_Z_DR(3 * PlfsrfFiles.TurnAngles))
+    End Sub
+
+    <Fact>
+    Public Sub ForcesChartZoomsHidesComponentsAndCopiesTheForces()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        f.TSM_plfsrf_Forces.PerformClick()
+        Dim ff As FormForces = Global.synoBex.My.MyProject.Forms.FormForces
+        Dim c = ff.ChartForces
+        ff.Forces_Komponente1ToolStripMenuItem.PerformClick()
+        Assert.False(c.Series(0).Enabled)
+        ' Zoom to the selection 0 .. 0.1 s: the frames 0 and 1 remain.
+        ff.TSM_Forces_ZoomIn.PerformClick()
+        Dim a = c.ChartAreas(0)
+        Dim x0 As Integer = CInt(a.AxisX.ValueToPixelPosition(0.0)) + 1, x1 As Integer = CInt(a.AxisX.ValueToPixelPosition(0.1))
+        Dim y0 As Integer = CInt(a.AxisY.ValueToPixelPosition(a.AxisY.Maximum)) + 1, y1 As Integer = CInt(a.AxisY.ValueToPixelPosition(0.0))
+        PlfsrfFiles.Mouse(c, "OnMouseDown", x0, y0)
+        Threading.Thread.Sleep(60)
+        PlfsrfFiles.Mouse(c, "OnMouseMove", x1, y1)
+        PlfsrfFiles.Mouse(c, "OnMouseUp", x1, y1)
+        Assert.Equal(1, ff.plfsrf_iFrameEnde)
+        Assert.Equal(2, c.Series(2).Points.Count)
+        ff.TSM_Forces_Standard.PerformClick()
+        Assert.Equal(3, c.Series(2).Points.Count)
+        ' What F copies after its question: time and the three forces of every frame.
+        ff.Kraftwerte_Zwischenablage()
+        Dim lines As String() = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(3, lines.Length)
+        Assert.Equal(String.Join(vbTab, CDbl(0.1F), 200.0, 300.0, 400.0), lines(1))
+    End Sub
+
 End Class
