@@ -159,9 +159,9 @@ Public Module PlfsrfFiles
         Next
     End Sub
 
-    ''' <summary>Raises a mouse event of a control with the left button, as the user's mouse does.</summary>
-    Public Sub Mouse(c As Control, sEvent As String, x As Integer, y As Integer)
-        c.GetType().GetMethod(sEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    ''' <summary>Raises a mouse event of a control (left button unless given), as the user's mouse does.</summary>
+    Public Sub Mouse(c As Control, sEvent As String, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        c.GetType().GetMethod(sEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(button, 1, x, y, 0)})
     End Sub
 
 End Module

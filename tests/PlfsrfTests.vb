@@ -220,4 +220,40 @@ Public Class PlfsrfTests
         Assert.Equal(String.Join(vbTab, CDbl(0.1F), 200.0, 300.0, 400.0), lines(1))
     End Sub
 
+    <Fact>
+    Public Sub ClickingTwoEdgePointsMeasuresTheirDistance()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteMilling)
+        ' Points 0 and 4 of the top edge: (0, 0) with height 0 and (70, 0) with height 28000, which
+        ' is 28000 / 65536 of the z range from 10 down to -20 µm.
+        Click(f, 0)
+        Assert.StartsWith("X0 = " & Format(0.0, "0.000") & " mm   Y0 = " & Format(0.0, "0.000") & " mm   Z0 = " & Format(10.0, "0.000") & " µm", f.StatusText)
+        Click(f, 4)
+        Assert.StartsWith("dX = " & Format(70.0, "0.000") & " mm   dY = " & Format(0.0, "0.000") & " mm   dZ = " & Format(-28000 / 65536 * 30, "0.000") & " µm", f.StatusText)
+    End Sub
+
+    ''' <summary>Moves the mouse onto edge point i (as the viewport maps it) and clicks there.</summary>
+    Private Shared Sub Click(f As Form1, i As Integer)
+        Dim p = f.VP.WorldToScreen(f.plfsrf_Points(3 * i), f.plfsrf_Points(3 * i + 1), f.plfsrf_Points(3 * i + 2))
+        Dim x As Integer = CInt(p.X), y As Integer = f.VP.Height - CInt(p.Y)
+        Threading.Thread.Sleep(30)
+        PlfsrfFiles.Mouse(f.VP, "OnMouseMove", x, y, MouseButtons.None)
+        PlfsrfFiles.Mouse(f.VP, "OnMouseClick", x, y)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingARulerMovesIt()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteMilling)
+        ' The handle of the X ruler lies at (-5, 0); the ruler moves along Y only.
+        Dim p = f.VP.WorldToScreen(f.plfsrf_VBOScale1(0), f.plfsrf_VBOScale1(1), f.plfsrf_VBOScale1(2))
+        Dim k As Double = f.VP.ClientSize.Height / f.VP.Camera.Distance
+        Dim x As Integer = CInt(p.X), y0 As Integer = f.VP.Height - CInt(p.Y), y1 As Integer = y0 - CInt(10 * k)
+        PlfsrfFiles.Mouse(f.VP, "OnMouseDown", x, y0)
+        Threading.Thread.Sleep(30)
+        PlfsrfFiles.Mouse(f.VP, "OnMouseMove", x, y1)
+        PlfsrfFiles.Mouse(f.VP, "OnMouseUp", x, y1)
+        Assert.Equal((y0 - y1) / k, f.plfsrf_Scale1Pos.Y, 6)
+        Assert.Equal(CSng(f.plfsrf_Scale1Pos.Y), f.plfsrf_VBOScale1(1))
+        Assert.Equal(-5.0, f.plfsrf_Scale1Pos.X)
+    End Sub
+
 End Class
