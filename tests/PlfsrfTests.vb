@@ -256,4 +256,33 @@ Public Class PlfsrfTests
         Assert.Equal(-5.0, f.plfsrf_Scale1Pos.X)
     End Sub
 
+    <Fact>
+    Public Sub FrfMenuShowsTheSurfaceFrfs()
+        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
+        Assert.True(f.TSM_plfsrf_FRFs.Available)
+        f.TSM_plfsrf_FRFs.PerformClick()
+        Dim c = Global.synoBex.My.MyProject.Forms.FormFRF.ChartFRF
+        Assert.True(Global.synoBex.My.MyProject.Forms.FormFRF.Visible)
+        Assert.False(Panel.Visible)
+        ' GXX at 10 and 20 Hz from the real parts 1 and 2 of the two FRF rows.
+        Assert.Equal("GXX,REL", c.Series(0).Name)
+        Assert.Equal(2, c.Series(0).Points.Count)
+        Assert.Equal(20.0, c.Series(0).Points(1).XValue)
+        Assert.Equal(2.0, c.Series(0).Points(1).YValues(0), 5)
+    End Sub
+
+    <Fact>
+    Public Sub HalfResolutionKeepsEverySecondGridPoint()
+        Dim s As String = Path.Combine(App.TempDir(), "surface.plfsrf")
+        PlfsrfFiles.WriteMilling(s)
+        Dim f As Form1 = App.Start()
+        ' What the Open dialog's file type "1/2 resolution" sets before the file is read.
+        f.plfsrf_istep = 2
+        f.plfall_Oeffnen(s, True)
+        Assert.Equal({0.0F, 20.0F, 40.0F, 60.0F}, f.plfsrf_X_X)
+        Assert.Equal({0.0F, 20.0F}, f.plfsrf_Y_TH)
+        Assert.Equal(CSng(PlfsrfFiles.MillHeight(6, 2)), f.plfsrf_Z_DR(3 * 2 + 1))
+        Assert.Equal(3 * 1, f.plfsrf_iQuadsWithoutWalls)
+    End Sub
+
 End Class
