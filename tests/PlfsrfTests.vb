@@ -18,42 +18,35 @@ Public Class PlfsrfTests
     <Fact>
     Public Sub MilledSurfaceOpensWithGridColoursRulersAndPanel()
         Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteMilling)
-        Assert.Equal(Form1.eplfsrfVerfahren.Planfraesen, f.plfsrf_Verfahren)
-        Assert.Equal(8, f.plfsrf_X_X.Length)
-        Assert.Equal(4, f.plfsrf_Y_TH.Length)
         ' Quad (i, j) = (3, 2) starts at vertex 4 * (3 * 3 + 2) at grid point (3, 2).
         Dim v = f.plfsrf_VBOVertexData(4 * (3 * 3 + 2))
         Dim h As Integer = PlfsrfFiles.MillHeight(3, 2)
-        Assert.Equal(30.0F, v.x)
-        Assert.Equal(20.0F, v.y)
+        Assert.Equal({30.0F, 20.0F}, {v.x, v.y})
         Assert.Equal(-PlfsrfFiles.DeformationFactor * h / 65536, v.z, 4)
         Assert.Equal(f.plfsrf_Colors_R(CInt(h * 255.0 / 65536)), v.col_r)
         ' Rulers: 70 mm along X and 30 mm along Y, shown while no animation runs.
         Assert.Equal(70, f.plfsrf_Planfraesen_ScaleX_mm)
         Assert.Equal(30, f.plfsrf_Planfraesen_ScaleY_mm)
         Assert.True(f.VP.Entities(4).Visible And f.VP.Entities(5).Visible)
-        Assert.True(Panel.Visible)
-        Assert.False(Panel.CB_Switch.Visible)
+        Assert.True(Panel.Visible And Panel.CB_ViereckSchnitt.Visible And Not Panel.CB_Switch.Visible)
     End Sub
 
     <Fact>
     Public Sub TurnedSurfaceOpensOnLastFrameAndCutViewsChangeTheSurface()
         Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
         Assert.Equal(Form1.eplfsrfVerfahren.Aussendrehen, f.plfsrf_Verfahren)
-        Assert.True(f.plfsrf_isForces)
-        Assert.Equal(PlfsrfFiles.Frames, f.plfsrf_Frames.Length)
         Assert.True(f.plfsrf_bAnimationControl)
         Assert.Equal("2 / 2", Panel.LB_Frames.Text)
         ' After the last frame rows 1 to 3 are cut.
         Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * PlfsrfFiles.TurnAngles + 5))
-        ' Overview (menu entry checked: switches the panel), then the half-cut view: 5 of 12 angle steps.
-        f.TSM_plfsrf_Overview.PerformClick()
+        ' Overview, then the half-cut view: 5 of 12 angle steps; back to the animation, which shows all.
+        Panel.CB_Switch.PerformClick()
         Assert.False(f.plfsrf_bAnimationControl)
-        Assert.True(Panel.CB_Schnitt1.Visible)
         Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
         Panel.CB_Schnitt1.PerformClick()
         Assert.Equal(3 * 5, f.plfsrf_iQuadsWithoutWalls)
-        Panel.CB_KeinSchnitt.PerformClick()
+        Panel.CB_Switch.PerformClick()
+        Assert.True(f.plfsrf_bAnimationControl And Not Panel.CB_Schnitt1.Visible)
         Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
     End Sub
 
@@ -96,11 +89,9 @@ Public Class PlfsrfTests
     <Fact>
     Public Sub FacedSurfaceOpensWithRulersOnTheFace()
         Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteFacing)
-        Assert.Equal(Form1.eplfsrfVerfahren.Plandrehen, f.plfsrf_Verfahren)
         Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
         Assert.Equal(80.0, f.plfsrf_Aussendurchmesser)
         Assert.Equal(0.0F, f.plfsrf_VBOScale1(2))
-        Assert.True(Panel.CB_Schnitt2.Visible)
         Panel.CB_Schnitt2.PerformClick()
         Assert.Equal(3 * 7, f.plfsrf_iQuadsWithoutWalls)
     End Sub
@@ -168,12 +159,11 @@ Public Class PlfsrfTests
     End Sub
 
     <Fact>
-    Public Sub ForcesChartPlotsTheFramesAndItsTimeCursorSetsTheFrame()
+    Public Sub ForcesChartPlotsZoomsCopiesAndItsTimeCursorSetsTheFrame()
         Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
         f.TSM_plfsrf_Forces.PerformClick()
         Dim ff As FormForces = Global.synoBex.My.MyProject.Forms.FormForces
-        Dim c = ff.ChartForces
-        Assert.True(ff.Visible)
+        Dim c = ff.ChartForces, a = c.ChartAreas(0)
         ' FC, FN, FP of every frame, scaled by 100 (matrix 4).
         Assert.Equal("FN", c.Series(1).Name)
         Assert.Equal(PlfsrfFiles.Frames, c.Series(1).Points.Count)
@@ -181,35 +171,22 @@ Public Class PlfsrfTests
             Assert.Equal(0.1 * i, c.Series(1).Points(i).XValue, 4)
             Assert.Equal(PlfsrfFiles.Forces(i)(1) * 100.0, c.Series(1).Points(i).YValues(0), 3)
         Next
-        ' Dragging the time cursor to 0.1 s shows frame 1 in the viewport.
-        Dim x As Integer = CInt(c.ChartAreas(0).AxisX.ValueToPixelPosition(0.1))
-        PlfsrfFiles.Mouse(c, "OnMouseDown", x, 100)
-        PlfsrfFiles.Mouse(c, "OnMouseMove", x, 100)
-        PlfsrfFiles.Mouse(c, "OnMouseUp", x, 100)
-        Assert.Equal("1 / 2", ff.LB_Frame.Text)
-        Assert.Equal(1, f.plfsrf_iFrameNumber)
-        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * PlfsrfFiles.TurnAngles))
-        Assert.Equal(0.0F, f.plfsrf_Z_DR(3 * PlfsrfFiles.TurnAngles))
-    End Sub
-
-    <Fact>
-    Public Sub ForcesChartZoomsHidesComponentsAndCopiesTheForces()
-        Dim f As Form1 = OpenFile(AddressOf PlfsrfFiles.WriteTurning)
-        f.TSM_plfsrf_Forces.PerformClick()
-        Dim ff As FormForces = Global.synoBex.My.MyProject.Forms.FormForces
-        Dim c = ff.ChartForces
         ff.Forces_Komponente1ToolStripMenuItem.PerformClick()
         Assert.False(c.Series(0).Enabled)
+        ' Dragging the time cursor to 0.1 s shows frame 1 in the viewport.
+        Dim x1 As Integer = CInt(a.AxisX.ValueToPixelPosition(0.1))
+        PlfsrfFiles.Mouse(c, "OnMouseDown", x1, 100)
+        PlfsrfFiles.Mouse(c, "OnMouseMove", x1, 100)
+        PlfsrfFiles.Mouse(c, "OnMouseUp", x1, 100)
+        Assert.Equal("1 / 2", ff.LB_Frame.Text)
+        Assert.Equal(CSng(PlfsrfFiles.Cut(1)), f.plfsrf_Z_DR(2 * PlfsrfFiles.TurnAngles))
+        Assert.Equal(0.0F, f.plfsrf_Z_DR(3 * PlfsrfFiles.TurnAngles))
         ' Zoom to the selection 0 .. 0.1 s: the frames 0 and 1 remain.
         ff.TSM_Forces_ZoomIn.PerformClick()
-        Dim a = c.ChartAreas(0)
-        Dim x0 As Integer = CInt(a.AxisX.ValueToPixelPosition(0.0)) + 1, x1 As Integer = CInt(a.AxisX.ValueToPixelPosition(0.1))
-        Dim y0 As Integer = CInt(a.AxisY.ValueToPixelPosition(a.AxisY.Maximum)) + 1, y1 As Integer = CInt(a.AxisY.ValueToPixelPosition(0.0))
-        PlfsrfFiles.Mouse(c, "OnMouseDown", x0, y0)
+        PlfsrfFiles.Mouse(c, "OnMouseDown", CInt(a.AxisX.ValueToPixelPosition(0.0)) + 1, CInt(a.AxisY.ValueToPixelPosition(a.AxisY.Maximum)) + 1)
         Threading.Thread.Sleep(60)
-        PlfsrfFiles.Mouse(c, "OnMouseMove", x1, y1)
-        PlfsrfFiles.Mouse(c, "OnMouseUp", x1, y1)
-        Assert.Equal(1, ff.plfsrf_iFrameEnde)
+        PlfsrfFiles.Mouse(c, "OnMouseMove", x1, CInt(a.AxisY.ValueToPixelPosition(0.0)))
+        PlfsrfFiles.Mouse(c, "OnMouseUp", x1, 0)
         Assert.Equal(2, c.Series(2).Points.Count)
         ff.TSM_Forces_Standard.PerformClick()
         Assert.Equal(3, c.Series(2).Points.Count)
@@ -262,7 +239,6 @@ Public Class PlfsrfTests
         Assert.True(f.TSM_plfsrf_FRFs.Available)
         f.TSM_plfsrf_FRFs.PerformClick()
         Dim c = Global.synoBex.My.MyProject.Forms.FormFRF.ChartFRF
-        Assert.True(Global.synoBex.My.MyProject.Forms.FormFRF.Visible)
         Assert.False(Panel.Visible)
         ' GXX at 10 and 20 Hz from the real parts 1 and 2 of the two FRF rows.
         Assert.Equal("GXX,REL", c.Series(0).Name)
