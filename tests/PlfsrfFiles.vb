@@ -72,7 +72,7 @@ Public Module PlfsrfFiles
     End Sub
 
     ''' <summary>
-    ''' Outer turning with forces and two FRF rows (10 Hz: GXX 1, 20 Hz: GXX 2). The stored grid is
+    ''' Outer turning with forces and two FRF rows (10 Hz: GXX 1, GYY 0.5, GZZ 0.2; 20 Hz twice that). The stored grid is
     ''' the state after the last frame: rows 1 to 3 cut.
     ''' </summary>
     Public Sub WriteTurning(sFile As String)
@@ -82,7 +82,7 @@ Public Module PlfsrfFiles
                 zSoll(i) = TurnRadius
             Next
             WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.2.2", TurnX, Angles(), zSoll, Function(i, j) If(i >= 1, Cut(i - 1), 0),
-                         {10.0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 20.0, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+                         {10.0, 1, 0.5, 0.2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 20.0, 2, 1, 0.4, 0, 0, 0, 0, 0, 0, 0, 0, 0})
             WriteFrames(bw, TurnAngles)
         End Using
     End Sub
@@ -124,7 +124,7 @@ Public Module PlfsrfFiles
                              height As Func(Of Integer, Integer, Integer), frf As Double())
         bw.Write(sKennung)
         bw.Write(18)
-        For Each d In {DeformationFactor, 1.0, 0.0, 100.0, 10.0, 0.0, 1.0, 0.1}
+        For Each d In {DeformationFactor, 1.0, 0.0, 50.0, 10.0, 0.1, 10.0, 1.0}
             bw.Write(d)
         Next
         For n = 1 To 10
