@@ -114,6 +114,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             MyBase.OnPaint(e)
         End Sub
 
+        ''' <summary>A click in the chart gives it the keyboard focus, so the form's key handlers see the keys.</summary>
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            Focus()
+            MyBase.OnMouseDown(e)
+        End Sub
+
         ''' <summary>The pane as last laid out; laid out anew first if the chart has changed size since
         ''' (or was never laid out).</summary>
         Friend Function LaidOutPane() As ZG.GraphPane
