@@ -235,7 +235,7 @@ Namespace devDept.Eyeshot
         Public Image As Bitmap
         Public Name As String
         Public ToolTipText As String
-        Public Style As styleType
+        Friend Style As styleType
         Public Visible As Boolean
         Public Enabled As Boolean = True
         Public Pushed As Boolean
@@ -329,7 +329,7 @@ Namespace devDept.Eyeshot
             HorizontalTopCenter
         End Enum
 
-        Public Const ButtonSize As Integer = 32
+        Friend Const ButtonSize As Integer = 32
         Public Buttons As ToolBarButtonList
         Public Visible As Boolean
 

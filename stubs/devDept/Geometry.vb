@@ -89,31 +89,31 @@ Namespace devDept.Geometry
             Me.Z = z
         End Sub
 
-        Public Shared ReadOnly Property AxisX As Vector3D
+        Friend Shared ReadOnly Property AxisX As Vector3D
             Get
                 Return New Vector3D(1, 0, 0)
             End Get
         End Property
 
-        Public Shared ReadOnly Property AxisY As Vector3D
+        Friend Shared ReadOnly Property AxisY As Vector3D
             Get
                 Return New Vector3D(0, 1, 0)
             End Get
         End Property
 
-        Public Shared ReadOnly Property AxisZ As Vector3D
+        Friend Shared ReadOnly Property AxisZ As Vector3D
             Get
                 Return New Vector3D(0, 0, 1)
             End Get
         End Property
 
-        Public ReadOnly Property Length As Double
+        Friend ReadOnly Property Length As Double
             Get
                 Return Math.Sqrt(X * X + Y * Y + Z * Z)
             End Get
         End Property
 
-        Public Sub Normalize()
+        Friend Sub Normalize()
             Dim l As Double = Length
             If l = 0 Then Exit Sub
             X /= l
@@ -121,7 +121,7 @@ Namespace devDept.Geometry
             Z /= l
         End Sub
 
-        Public Shared Function Cross(a As Vector3D, b As Vector3D) As Vector3D
+        Friend Shared Function Cross(a As Vector3D, b As Vector3D) As Vector3D
             Return New Vector3D(a.Y * b.Z - a.Z * b.Y, a.Z * b.X - a.X * b.Z, a.X * b.Y - a.Y * b.X)
         End Function
 
@@ -149,9 +149,9 @@ Namespace devDept.Geometry
     End Class
 
     Public Class Plane
-        Public Origin As Point3D
+        Friend Origin As Point3D
         ''' <summary>Unit normal.</summary>
-        Public AxisZ As Vector3D
+        Friend AxisZ As Vector3D
 
         Public Sub New(origin As Point3D, normal As Vector3D)
             Me.Origin = New Point3D(origin.X, origin.Y, origin.Z)
