@@ -285,7 +285,7 @@ Partial Public Class Form1
         ' iGroup is reused here as the number of new triangles: two per slice per beam, each with
         ' its own three vertices (9 floats). Example: 3 beams and 16 slices give 96 triangles, 864
         ' more floats and 288 more triangle entries.
-        iGroup = pla_arrBeams.Count \ 4 * (plfsim_iSlices + 0) * 2
+        iGroup = (pla_arrBeams.Count \ 4) * (plfsim_iSlices + 0) * 2
         lngN_arrVertices = UBound(pla_arrVertices) + 1
         iTriAnzahl = UBound(pla_arrTriangles) + 1
         ' ReDim Preserve to UBound + n makes the array exactly n elements longer.

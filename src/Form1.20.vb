@@ -787,6 +787,7 @@ Partial Public Class Form1
 
 
         End If
+        StatusText = sFile_PlfSim
 
         Me.Text = Me.synoBex & " - " & strFileName
 

@@ -405,7 +405,7 @@ Partial Public Class Form1
     Protected Friend plfall_MouseMoveStartzeit As DateTime
 
     Protected Friend plfsim_ActionMode As eActionMode
-    Protected Friend plfsim_iSlices As Integer = 16
+    Protected Friend plfsim_iSlices As Integer = 6
     ''' <summary>
     ''' This is an array of lists. The array is Nothing until sized, and after ReDim every slot is
     ''' still Nothing until a New List is stored in it.
