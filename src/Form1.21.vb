@@ -298,11 +298,12 @@ Partial Public Class Form1
         ' FileMode.Create truncates an existing file before anything is written.
         Using writer As BinaryWriter = New BinaryWriter(File.Open(sFile, FileMode.Create), encoding)
             ' Self weight selects V2013.1.1.2.0.0, whose load cases include the translation values
-            ' written below. Stress values select V2013.1.1.0.1.0. V2013.1.1.1.0.0 is only read,
-            ' never written here.
+            ' written below, also when there are stress values: that header has no stress, so the
+            ' stress bytes at the end are not read back. Otherwise stress values select
+            ' V2013.1.1.0.1.0. V2013.1.1.1.0.0 is only read, never written here.
             If plfsim_isSelfWeight = False And plfsim_bhasStressValues = False Then writer.Write("renlania GmbH plfsim V2013.1.1.0.0.0")
             If plfsim_isSelfWeight = False And plfsim_bhasStressValues = True Then writer.Write("renlania GmbH plfsim V2013.1.1.0.1.0")
-            If plfsim_isSelfWeight = True And plfsim_bhasStressValues = False Then writer.Write("renlania GmbH plfsim V2013.1.1.2.0.0")
+            If plfsim_isSelfWeight = True Then writer.Write("renlania GmbH plfsim V2013.1.1.2.0.0")
             writer.Write(UBound(pla_arrVertices))
             writer.Write(UBound(pla_arrTriangles))
             ' The count is written as an upper bound minus the deleted results. With 5 results
@@ -588,7 +589,9 @@ Partial Public Class Form1
 
             'wenn spannungswerte vorhanden sind: nach den ergebnisdaten auch die spannungswerte anfügen
             If plfsim_bhasStressValues Then
-                For j = 0 To UBound(pla_arrResults)
+                For i2 As Integer = 0 To UBound(pla_arrResults)
+                    ' Same order as the result records and data above.
+                    j = If(plfsim_arrResultOrder.Count = pla_arrResults.Length, plfsim_arrResultOrder(i2), i2)
                     If pla_arrResults(j).bShallBeDeleted Then
                     Else
                         For tt = j * pla_vcountmax * 1 To (j + 1) * pla_vcountmax * 1 - 1

@@ -86,8 +86,8 @@ Partial Public Class Form1
             plfsim_bPartColorsAreSet = True
             For i = 0 To UBound(pla_arrGroups)
                 ' Spreads the groups evenly over the texture range 0..1. With 5 groups they get 0,
-                ' 0.25, 0.5, 0.75 and 1.
-                tex = i / (pla_arrGroups.Length - 1)
+                ' 0.25, 0.5, 0.75 and 1; a single group gets 0.
+                tex = i / Math.Max(1, pla_arrGroups.Length - 1)
                 ' TriangleStart and TriangleEnde are indices into pla_arrTriangles, so \ 3 gives
                 ' the triangle number and j * 3 gives its first corner slot.
                 For j = pla_arrGroups(i).TriangleStart \ 3 To pla_arrGroups(i).TriangleEnde \ 3
@@ -155,7 +155,7 @@ Partial Public Class Form1
         If plfsim_FEColors = False And plfsim_bPartColorsAreSet = False Then 'Assign Colors to Parts
             plfsim_bPartColorsAreSet = True
             For i = 0 To UBound(pla_arrGroups)
-                tex = i / (pla_arrGroups.Length - 1)
+                tex = i / Math.Max(1, pla_arrGroups.Length - 1)
                 For j = pla_arrGroups(i).TriangleStart \ 3 To pla_arrGroups(i).TriangleEnde \ 3
                     iAdd2 = j * 3
                     plfsim_VBOTextureCoords(iAdd2) = tex

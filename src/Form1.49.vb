@@ -721,6 +721,8 @@ Partial Public Class Form1
                 Dim startindex As Integer = pla_arrResultData.Length
                 ' startindex is where this file's data begins, after the existing values.
                 ReDim Preserve pla_arrResultData(pla_arrResultData.Length + ((resultFramesNo + 1) * (verticesNo + 1)) - 1)
+                ' The imported file has no stress values; its frames get stress 0, one byte per vertex.
+                If plfsim_bhasStressValues Then ReDim Preserve pla_arrStressData(pla_arrResults.Length * ((verticesNo + 1) \ 3) - 1)
 
                 For j = 0 To (resultFramesNo + 1) * (verticesNo + 1) - 1 Step 1
 

@@ -89,6 +89,7 @@ Partial Public Class Form1
                     ' covers the picking points added below and any entity appended later while
                     ' the mode is active.
                     plfsim_iAddLines_StartEntity = VP.Entities.Count
+                    plfsim_arrAddNodes.Clear()
 
                     ' One flag per vertex, because pla_arrVertices holds flat x, y, z triples. For
                     ' example, 30 values give 10 flags, indices 0 to 9.

@@ -551,6 +551,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub TSMSide_Save_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSMSide_Save.Click
+        ' A .pla model is only written as a new .plfsim, so the .pla itself is left untouched.
+        If plfall_iDisplayMode = eDisplaymode.pla Then TSMSide_SaveAs_Click(Nothing, Nothing) : Exit Sub
         Me.Text = synoBex
         Dim bWriteIsPossible As Boolean = True
         Try
