@@ -130,7 +130,7 @@ Partial Public Class Form1
                     ' EdgeStart and EdgeEnde are halved and multiplied by 6: two vertices and six
                     ' floats per line. Example: EdgeStart 10 and EdgeEnde 14 give offsets 30, 36
                     ' and 42, which is three lines. The end is inclusive.
-                    For j = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                    For j = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                         Me.plfsim_VBOUndeformedLines(j) = Me.plfsim_VBOUndeformedLines_AllParts(j)
                         Me.plfsim_VBOUndeformedLines(j + 1) = Me.plfsim_VBOUndeformedLines_AllParts(j + 1)
                         Me.plfsim_VBOUndeformedLines(j + 2) = Me.plfsim_VBOUndeformedLines_AllParts(j + 2)
@@ -150,7 +150,7 @@ Partial Public Class Form1
             Else
                 ' Hidden groups keep their slots but are zeroed, so the offsets of later groups do
                 ' not shift.
-                For k = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                For k = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                     Me.plfsim_VBOUndeformedLines(k + 0) = 0.0F
                     Me.plfsim_VBOUndeformedLines(k + 1) = 0.0F
                     Me.plfsim_VBOUndeformedLines(k + 2) = 0.0F
@@ -184,7 +184,7 @@ Partial Public Class Form1
                     'Die Transformationsmatrix für die Einzelteile
                     If DA = 0 Then
                         If Me.pla_arrGroups(i).EdgeStart > 0 Or Me.pla_arrGroups(i).EdgeEnde > 0 Then
-                            For j = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                            For j = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                                 Me.plfsim_VBOUndeformedLines(j) = Me.plfsim_VBOUndeformedLines_AllParts(j) + Me.plfsim_SelfWeight_dX
                                 Me.plfsim_VBOUndeformedLines(j + 1) = Me.plfsim_VBOUndeformedLines_AllParts(j + 1) + Me.plfsim_SelfWeight_dY
                                 Me.plfsim_VBOUndeformedLines(j + 2) = Me.plfsim_VBOUndeformedLines_AllParts(j + 2) + Me.plfsim_SelfWeight_dZ
@@ -218,7 +218,7 @@ Partial Public Class Form1
                             ' compounds. The Double results are narrowed when stored back as
                             ' Single.
                             Dim Punkt As Point3D = New Point3D(0, 0, 0)
-                            For j = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                            For j = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                                 Punkt.X = Me.plfsim_VBOUndeformedLines_AllParts(j + 0)
                                 Punkt.Y = Me.plfsim_VBOUndeformedLines_AllParts(j + 1)
                                 Punkt.Z = Me.plfsim_VBOUndeformedLines_AllParts(j + 2)
@@ -245,7 +245,7 @@ Partial Public Class Form1
                     End If
                 Else
                     ' Parts not marked for moving keep their original coordinates.
-                    For k = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                    For k = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                         Me.plfsim_VBOUndeformedLines(k) = Me.plfsim_VBOUndeformedLines_AllParts(k)
                         Me.plfsim_VBOUndeformedLines(k + 1) = Me.plfsim_VBOUndeformedLines_AllParts(k + 1)
                         Me.plfsim_VBOUndeformedLines(k + 2) = Me.plfsim_VBOUndeformedLines_AllParts(k + 2)
@@ -255,7 +255,7 @@ Partial Public Class Form1
                     Next
                 End If
             Else
-                For m = Me.pla_arrGroups(i).EdgeStart \ 2 * 6 To Me.pla_arrGroups(i).EdgeEnde \ 2 * 6 Step 6
+                For m = (Me.pla_arrGroups(i).EdgeStart \ 2) * 6 To (Me.pla_arrGroups(i).EdgeEnde \ 2) * 6 Step 6
                     Me.plfsim_VBOUndeformedLines(m + 0) = 0.0F
                     Me.plfsim_VBOUndeformedLines(m + 1) = 0.0F
                     Me.plfsim_VBOUndeformedLines(m + 2) = 0.0F
