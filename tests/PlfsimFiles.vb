@@ -3,10 +3,9 @@ Imports System.Text
 Imports System.Threading
 
 ''' <summary>
-''' Writes the small structure the pla and plfsim tests use: a plate of four triangles (group
-''' "Platte"), a wall of two triangles on the plate's back edge (group "Wand") and a beam of two
-''' line elements hanging from the plate's right front corner (group "Balken", diameter 10). Three
-''' results: a static one and two "Hz" ones.
+''' The pla/plfsim test structure: a plate of four triangles ("Platte"), a wall of two on its back
+''' edge ("Wand"), a beam of two line elements (diameter 10) below its right front corner
+''' ("Balken"); results: one static, two "Hz".
 ''' </summary>
 Module PlfsimFiles
 
@@ -59,10 +58,9 @@ Module PlfsimFiles
     Public Const BeamRadius As Double = 5
 
     ''' <summary>
-    ''' Writes the same structure as a .plfsim the way plfsim_SaveFile (Form1.21.vb) lays it out, with
-    ''' stress values: vertices 0..9 are the .pla vertices 1..10, each beam is a six-sided tube of 12
-    ''' triangles with their own 36 corners (vertices 10..81) as the .pla conversion builds them.
-    ''' Triangles 0..3 Platte, 4..5 Wand, 6..29 Balken; feature edges 0..5 Platte, 6..9 Wand.
+    ''' The same structure as plfsim_SaveFile (Form1.21.vb) writes it: vertices 0..9 are the .pla's
+    ''' 1..10, each beam a six-sided tube of 12 triangles with own corners (vertices 10..81).
+    ''' Triangles 0..3 Platte, 4..5 Wand, 6..29 Balken; edges 0..5 Platte, 6..9 Wand.
     ''' </summary>
     Function WritePlfsim(sDir As String, Optional sName As String = "modell.plfsim", Optional bStress As Boolean = True, Optional bOneGroup As Boolean = False) As String
         Dim pts As New List(Of Double()), src As New List(Of Integer)
@@ -71,7 +69,7 @@ Module PlfsimFiles
             Dim p1 As Double() = Vertex(b(0) - 1), p2 As Double() = Vertex(b(1) - 1)
             Dim ring = Function(p As Double(), k As Integer) New Double() {p(0) + BeamRadius * Math.Cos(k * Math.PI / 3), p(1) + BeamRadius * Math.Sin(k * Math.PI / 3), p(2)}
             For k As Integer = 0 To 5
-                ' (a_k, b_k, a_k+1) and (a_k+1, b_k, b_k+1), a around the start, b around the end.
+                ' (a_k, b_k, a_k+1), (a_k+1, b_k, b_k+1): a rings the start, b the end.
                 pts.Add(ring(p1, k)) : pts.Add(ring(p2, k)) : pts.Add(ring(p1, k + 1))
                 pts.Add(ring(p1, k + 1)) : pts.Add(ring(p2, k)) : pts.Add(ring(p2, k + 1))
                 src.AddRange({b(0), b(1), b(0), b(0), b(1), b(1)})

@@ -1,11 +1,7 @@
 Imports synoBex
 Imports PF = synoBex.Tests.PlfsimFiles
 
-''' <summary>
-''' The pla and plfsim jobs (P1, P2, S1–S11) and the Groups and Results windows for them, run on the
-''' structure PlfsimFiles writes. Vertex v of the .pla is vertex v - 1 of the .plfsim; edges are
-''' compared as "low-high" vertex pairs.
-''' </summary>
+''' <summary>The pla/plfsim jobs (P1, P2, S1–S11, C16) on PlfsimFiles' structure; edges as "low-high" vertex pairs.</summary>
 <Collection("UI")>
 Public Class PlfsimTests
 
@@ -31,7 +27,7 @@ Public Class PlfsimTests
         Forms.Form_ChangesAccept.CB_Apply.PerformClick()
     End Sub
 
-    ''' <summary>Selects an edit-mode entity and presses Delete in the viewport, which flags it.</summary>
+    ''' <summary>Selects an edit-mode entity and presses Delete, which flags it.</summary>
     Private Shared Sub Flag(f As Form1, iEntity As Integer)
         f.VP.Entities(iEntity).Selected = True
         PF.Raise(f, "VP_KeyDown", New KeyEventArgs(Keys.Delete))
