@@ -552,12 +552,6 @@ Partial Public Class Form1
         If plfall_iDisplayMode = eDisplaymode.pla Then TSMSide_SaveAs_Click(Nothing, Nothing) : Exit Sub
         Me.Text = synoBex
         Dim bWriteIsPossible As Boolean = True
-        ' A .pla model has no writer of its own; it is saved by converting it (Save As), before
-        ' the .pla file could be truncated below.
-        If plfall_iDisplayMode = eDisplaymode.pla Then
-            TSMSide_SaveAs_Click(Nothing, Nothing)
-            Exit Sub
-        End If
         Try
             ' Only checks that the file can be written; it is not truncated, because Write_plfsrf
             ' reads header and body back from it. If the file cannot be opened or the path is
