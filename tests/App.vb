@@ -9,10 +9,14 @@ Imports synoBex
 Module App
 
     Function Start() As Form1
-        Dim f As Form1 = Global.synoBex.My.MyProject.Forms.Form1
-        If f.Visible Then f.Close()
+        ' Windows a test left open are closed with the main window, and every test starts from the
+        ' default settings.
+        For Each w As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+            w.Close()
+        Next
         Global.synoBex.My.MyProject.Forms.Form1 = Nothing
         With Global.synoBex.My.MySettings.Default
+            .Reset()
             .plfall_bFirstOpen = False
             .plfsim_bFirstOpen = False
             .plfmod_bFirstOpen = False
@@ -20,7 +24,7 @@ Module App
             .plfsrf_bFirstOpen = False
             .plftmp_bFirstOpen = False
         End With
-        f = Global.synoBex.My.MyProject.Forms.Form1
+        Dim f As Form1 = Global.synoBex.My.MyProject.Forms.Form1
         f.Show()
         Application.DoEvents()
         Return f

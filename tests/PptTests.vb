@@ -57,10 +57,11 @@ Public Class PptTests
     ' capture is content throughout.
     <Fact>
     Public Sub F11PastesCoordinateSystemIconBottomLeft()
-        Global.synoBex.My.MySettings.Default.plfall_ColorTheme = Form1.eColorTheme.Dark
         Dim sFile As String = Path.Combine(App.TempDir(), "ppt.plfsim")
         PptFiles.WritePlfsim(sFile, "Statik")
         Dim f As Form1 = App.Open(sFile)
+        f.plfall_ColorTheme = Form1.eColorTheme.Dark
+        f.plfall_SetBackgroundAndStyle(True)
         Dim iSize As Integer = f.VP.CoordinateSystemIcon.Size
         f.VP.CoordinateSystemIcon.Size = 40
         Dim r As Rectangle = f.VP.CoordinateSystemIcon.GetBounds(f.VP.Viewports(0))

@@ -38,7 +38,6 @@ Public Class StartTests
         f.plfall_iDefaultNumberofFrames = iFrames + 1
         f.Close()
         Assert.Equal(iFrames + 1, Global.synoBex.My.MySettings.Default.DefaultNumberofFrames)
-        Global.synoBex.My.MySettings.Default.DefaultNumberofFrames = iFrames
     End Sub
 
 End Class
