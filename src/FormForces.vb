@@ -726,42 +726,42 @@ Public Class FormForces
     ' CType to Long rounds to nearest, not down. Example: a range of 30 with x1 = 12.3 and x2 =
     ' 42.3 gives x1 = 10, posi_x2 = 50 and an interval of 10.
     If range >= 500 And range < 1000 Then
-      x1 = (CType(x1, Long)) \ 250 * 250
+      x1 = ((CType(x1, Long)) \ 250) * 250
       posi_x2 = ((CType(posi_x2, Long)) \ 250 + 1) * 250
       xInter = 250
     End If
     If range >= 200 And range < 500 Then
-      x1 = (CType(x1, Long)) \ 100 * 100
+      x1 = ((CType(x1, Long)) \ 100) * 100
       posi_x2 = ((CType(posi_x2, Long)) \ 100 + 1) * 100
       xInter = 100
     End If
     If range >= 100 And range < 200 Then
-      x1 = (CType(x1, Long)) \ 50 * 50
+      x1 = ((CType(x1, Long)) \ 50) * 50
       posi_x2 = ((CType(posi_x2, Long)) \ 50 + 1) * 50
       xInter = 50
     End If
     If range >= 50 And range < 100 Then
-      x1 = (CType(x1, Long)) \ 25 * 25
+      x1 = ((CType(x1, Long)) \ 25) * 25
       posi_x2 = ((CType(posi_x2, Long)) \ 25 + 1) * 25
       xInter = 25
     End If
     If range >= 20 And range < 50 Then
-      x1 = (CType(x1, Long)) \ 10 * 10
+      x1 = ((CType(x1, Long)) \ 10) * 10
       posi_x2 = ((CType(posi_x2, Long)) \ 10 + 1) * 10
       xInter = 10
     End If
     If range >= 10 And range < 20 Then
-      x1 = (CType(x1, Long)) \ 5 * 5
+      x1 = ((CType(x1, Long)) \ 5) * 5
       posi_x2 = ((CType(posi_x2, Long)) \ 5 + 1) * 5
       xInter = 5
     End If
     If range >= 5 And range < 10 Then
-      x1 = (CType(x1, Long)) \ 2 * 2
+      x1 = ((CType(x1, Long)) \ 2) * 2
       posi_x2 = ((CType(posi_x2, Long)) \ 2 + 1) * 2
       xInter = 2
     End If
     If range >= 2 And range < 5 Then
-      x1 = (CType(x1, Long)) \ 1 * 1
+      x1 = ((CType(x1, Long)) \ 1) * 1
       posi_x2 = ((CType(posi_x2, Long)) \ 1 + 1) * 1
       xInter = 1
     End If

@@ -195,6 +195,9 @@ Public Class PlfsrfTests
         Dim lines As String() = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(3, lines.Length)
         Assert.Equal(String.Join(vbTab, CDbl(0.1F), 200.0, 300.0, 400.0), lines(1))
+        ' The axis limits widen outward to whole tick intervals: 30 .. 42 s gives 30 .. 45.
+        ff.plfsrf_SetzeKraftDiagrammGrenzen(30, 42, -10, 10, False)
+        Assert.Equal({30.0, 45.0}, {a.AxisX.Minimum, a.AxisX.Maximum})
     End Sub
 
     <Fact>
