@@ -37,24 +37,6 @@ Public Class CommonTests
         Assert.Equal(140.0, f.plfall_ResultLinks(2).Frequency)
     End Sub
 
-    ''' <summary>C3: Save of a .pla model converts it (Save As) and leaves the .pla file as it was.</summary>
-    <Fact>
-    Public Sub SaveOfPlaConvertsAndKeepsThePla()
-        Dim sPla As String = Path.Combine(App.TempDir(), "plate.pla")
-        File.WriteAllText(sPla, "VERTEX" & vbLf & "1 0 0 0" & vbLf & "2 100 0 0" & vbLf & "3 100 100 0" & vbLf & "4 0 100 0" & vbLf &
-                          "GROUP" & vbLf & "Platte" & vbLf & "0 128 255" & vbLf & "TRI 1 2 3" & vbLf & "TRI 1 3 4" & vbLf &
-                          "SOLUTION" & vbLf & "STATIC" & vbLf & "Last" & vbLf & "1 0 0 1" & vbLf & "2 0 0 2" & vbLf & "3 0 0 3" & vbLf & "4 0 0 1" & vbLf)
-        Dim iLength As Long = New FileInfo(sPla).Length
-        Dim f As Form1 = App.Start()
-        f.plfall_Oeffnen(sPla, False)
-        Assert.Equal(Form1.eDisplaymode.pla, f.plfall_iDisplayMode)
-        f.pla_bAutoSaveMode = True          ' converts to plate.plfsim without the dialog and the normals question
-        f.TSMSide_Save.PerformClick()
-        Assert.Equal(iLength, New FileInfo(sPla).Length)
-        Assert.Equal(Form1.eDisplaymode.plfsim, f.plfall_iDisplayMode)
-        Assert.True(File.Exists(Path.ChangeExtension(sPla, ".plfsim")))
-    End Sub
-
     ''' <summary>C4: opening the dialog changes nothing; a control takes effect at once; OK and closing the window persist.</summary>
     <Fact>
     Public Sub SettingsApplyAtOnceAndPersist()

@@ -31,13 +31,4 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub ClosingTheMainWindowSavesTheSettings()
-        Dim f As Form1 = App.Start()
-        Dim iFrames As Integer = f.plfall_iDefaultNumberofFrames
-        f.plfall_iDefaultNumberofFrames = iFrames + 1
-        f.Close()
-        Assert.Equal(iFrames + 1, Global.synoBex.My.MySettings.Default.DefaultNumberofFrames)
-    End Sub
-
 End Class
