@@ -2,6 +2,7 @@ Imports devDept.Eyeshot
 Imports devDept.Eyeshot.Entities
 Imports devDept.Geometry
 Imports devDept.Graphics
+Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Math
 
 Partial Public Class Form1

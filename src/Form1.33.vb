@@ -334,7 +334,7 @@ Partial Public Class Form1
                     For iStart = plfmod_Bauteile(iBauteil).Entities_Labels_Start To plfmod_Bauteile(iBauteil).Entities_Labels_Ende
                         VP.Labels(iStart).Visible = False
                         ' Advance even when hidden so that later parts stay aligned with
-                        ' plfmod_Knoten_Point3D.
+                        ' plfmod_Entity_Vertex_Mapping.
                         knNr = knNr + 1
                     Next
                 End If

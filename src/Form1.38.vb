@@ -1,4 +1,5 @@
 Option Explicit On
+Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Management
 
 Imports devDept.Graphics

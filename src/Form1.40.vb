@@ -257,7 +257,7 @@ Partial Public Class Form1
             plfsrf_VBOForces(k + 1) = by
             plfsrf_VBOForces(k + 2) = bz
             plfsrf_VBOForces(k + 3) = bx
-            plfsrf_VBOForces(k + 4) = by + ForcesList(iListe + 1 + 3)    ' zeigt eine Kraft Richtung Schnitt positiv
+            plfsrf_VBOForces(k + 4) = by + ForcesList(iListe + 1 + 3)    ' zeigt eine Moment
             plfsrf_VBOForces(k + 5) = bz
 
         End If

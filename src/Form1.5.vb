@@ -6,6 +6,7 @@ Imports devDept.Eyeshot
 Imports devDept.Eyeshot.Entities
 Imports devDept.Graphics
 Imports devDept.Geometry
+Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Globalization
 Imports System.Drawing.Imaging
 Partial Public Class Form1

@@ -5,6 +5,7 @@ Imports System.Math
 Imports System.Reflection.Emit
 Imports System.Runtime.CompilerServices
 
+Imports System.Windows.Forms.DataVisualization.Charting
 
 Imports devDept
 Imports devDept.Eyeshot

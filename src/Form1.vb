@@ -461,10 +461,6 @@ Partial Public Class Form1
     Protected Friend plfsim_isSelfWeight As Boolean
     Protected Friend plfsim_bhasStressValues As Boolean
 
-    ''' <summary>
-    ''' List fields are Nothing until a New List is assigned, and calling Add before that throws
-    ''' NullReferenceException.
-    ''' </summary>
     Protected Friend plfsim_SelfWeightLoadCase As New List(Of struc_SelfWeightLoadCase)
     Protected Friend plfsim_SelfWeightMoveParts As New List(Of Boolean)
     Protected Friend plfsim_iSelfWeightFrameNumber As Integer
@@ -486,9 +482,6 @@ Partial Public Class Form1
     Protected Friend plfsim_iDeleteElements_StartEntity As Integer
     Protected Friend plfsim_iSwitchElements_StartEntity As Integer
 
-    ''' <summary>
-    ''' These lists start as Nothing and need a New List before IDs can be added.
-    ''' </summary>
     Protected Friend plfsim_arrDeleteLines_IDs As New List(Of Integer)
     Protected Friend plfsim_arrDeleteElements_IDs As New List(Of Integer)
     Protected Friend plfsim_arrSwitchElements_IDs As New List(Of Integer)
@@ -632,7 +625,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Both bounds are Bytes, so each is limited to 0 to 255.
     ''' </summary>
-    Protected Friend plfsrf_MinColor As Byte = 0
+    Protected Friend plfsrf_MinColor As Byte
     Protected Friend plfsrf_MaxColor As Byte = 255
     Protected Friend plfsrf_Speicherpotenz As Double  'Je höher Speicherpotenz, umso öfter wird SRF-Bild gespeichert
 
@@ -903,9 +896,6 @@ Partial Public Class Form1
     Protected Friend view_MouseDownLocation As Point
     Protected Friend view_iLineUnderMouse As Integer
     Private view_iRotationAngleIndex As Integer
-    ''' <summary>
-    ''' This list is Nothing until a New List is assigned.
-    ''' </summary>
     Private view_lRotationAngles As New List(Of Double)
     Private view_bRotationIsRunning As Boolean
     Private view_RotationAxis As Vector3D

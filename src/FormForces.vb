@@ -761,7 +761,7 @@ Public Class FormForces
       xInter = 2
     End If
     If range >= 2 And range < 5 Then
-      x1 = ((CType(x1, Long)) \ 1) * 1
+      x1 = (CType(x1, Long)) \ 1 * 1
       posi_x2 = ((CType(posi_x2, Long)) \ 1 + 1) * 1
       xInter = 1
     End If

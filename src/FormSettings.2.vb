@@ -213,7 +213,7 @@ Partial Public Class FormSettings
             ComboBox_plfmod_ColorScales.Items.Add("renlania (log)")
 
             ' The same two entries and mapping as in the German branch, which the handler reads
-            ' back: index 1 is _3_renlania_log, index 0 plain renlania.
+            ' back: index 1 is the log scale, index 0 the plain one.
             Select Case My.Forms.Form1.plfmod_iColorScale
                 Case Form1.eColorScale._3_renlania_log
                     ComboBox_plfmod_ColorScales.SelectedIndex = 1

@@ -41,8 +41,7 @@ Public Class Form_Groups
 
         ' Height of the whole table (header, all rows, border). Form1 caps the window height with
         ' it when it sets the window's size and place.
-        Form1.iGroupsRowHeight = DG_Groups.RowTemplate.Height
-        Form1.iGroupsHeight = DG_Groups.ColumnHeadersHeight + DG_Groups.Rows.Count * Form1.iGroupsRowHeight + 2
+        Form1.iGroupsHeight = DG_Groups.ColumnHeadersHeight + DG_Groups.Rows.Count * DG_Groups.RowTemplate.Height + 2
         Form1.FormPosition_geaendert()
 
     End Sub

@@ -14,8 +14,7 @@ Public Class Form_Results
 
         ' Height of the whole list (all rows, border). Form1 caps the window height with it when
         ' it sets the window's size and place.
-        Form1.iResultsRowHeight = DG_Results.RowTemplate.Height
-        Form1.iResultsHeight = DG_Results.Rows.Count * Form1.iResultsRowHeight + 2
+        Form1.iResultsHeight = DG_Results.Rows.Count * DG_Results.RowTemplate.Height + 2
         Form1.FormPosition_geaendert()
 
     End Sub

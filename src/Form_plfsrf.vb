@@ -424,7 +424,7 @@ Public Class Form_plfsrf
 
         If Not Form1.plfsrf_bAnimationControl Then
             If plfsrf_Planfraesen_IsCropped Then
-                Using pen1 As New Pen(Color.FromArgb(255, 153, 0), 2)
+                Using pen1 As New Pen(Form1.renlania_Orange, 2)
                     e.Graphics.DrawRectangle(pen1, iAuswahl_Pixel_X0, iAuswahl_Pixel_Y0, iAuswahl_Pixel_Breite - 1, iAuswahl_Pixel_Hoehe - 1)
                 End Using
             End If

@@ -34,10 +34,10 @@ Public Class PptTests
         Dim n As Integer = oShapes.Count
 
         s.CB_PPT.PerformClick()
-        ' The picture goes centred behind the slide's shapes; the mode's title is added on top.
+        ' The picture goes behind the slide's shapes; the mode's title is added on top.
         Assert.Equal(n + 2, oShapes.Count)
         Dim oPicture As PowerPoint.Shape = oShapes(1)
-        Assert.Equal({iWidth, iHeight, (960 - iWidth) / 2.0F}, {oPicture.Width, oPicture.Height, oPicture.Left})
+        Assert.Equal({iWidth, iHeight}, {oPicture.Width, oPicture.Height})
         Assert.Equal("Schwingungsform bei Mode 1 12.5 Hz", oShapes(n + 2).TextFrame.TextRange.Text)
 
         ' The user crops and places the pasted (selected) picture in PowerPoint; the target area

@@ -107,46 +107,24 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Property
     End Class
 
-    ' The running slide shows. No member the program calls starts one, so the list stays empty and
-    ' SlideShowWindows(1) fails as it does in PowerPoint when no show runs.
+    ' The running slide shows. No member the program calls starts one, so SlideShowWindows(1) fails
+    ' as it does in PowerPoint when no show runs.
     Public Class SlideShowWindows
-        Private ReadOnly lWindows As New List(Of SlideShowWindow)
-
         Default Public ReadOnly Property Item(Index As Integer) As SlideShowWindow
             Get
-                If Index < 1 OrElse Index > lWindows.Count Then
-                    Throw New COMException("SlideShowWindows.Item: " & Index & " is not in the valid range 1 to " & lWindows.Count & ".")
-                End If
-                Return lWindows(Index - 1)
+                Throw New COMException("SlideShowWindows.Item: no slide show is running.")
             End Get
         End Property
     End Class
 
     Public Class SlideShowWindow
         Public ReadOnly Property View As SlideShowView
-
-        Friend Sub New(presentation As Presentation)
-            View = New SlideShowView(presentation)
-        End Sub
     End Class
 
-    ' The show's position in the presentation, from slide 1 on.
     Public Class SlideShowView
-        Private ReadOnly oPresentation As Presentation
-        Private iSlide As Integer = 1
-
-        Friend Sub New(presentation As Presentation)
-            oPresentation = presentation
-        End Sub
-
         Public ReadOnly Property Slide As Slide
-            Get
-                Return oPresentation.Slides(iSlide)
-            End Get
-        End Property
 
         Public Sub [Next]()
-            If iSlide < oPresentation.Slides.Count Then iSlide += 1
         End Sub
     End Class
 

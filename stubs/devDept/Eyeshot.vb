@@ -232,8 +232,8 @@ Namespace devDept.Eyeshot
         End Enum
 
         Public Event Click As EventHandler
-        Public Image As Bitmap
-        Public Name As String
+        Friend Image As Bitmap
+        Friend Name As String
         Public ToolTipText As String
         Friend Style As styleType
         Public Visible As Boolean
@@ -421,7 +421,7 @@ Namespace devDept.Eyeshot
             ToolBar = toolBars(0)
         End Sub
 
-        Public ReadOnly Property Size As Size
+        Friend ReadOnly Property Size As Size
             Get
                 Return If(Owner Is Nothing, New Size(0, 0), Owner.ClientSize)
             End Get
@@ -568,8 +568,8 @@ Namespace devDept.Eyeshot
 
         ''' <summary>What DrawOverlay draws on: the control's Graphics and size.</summary>
         Public Class DrawSceneParams
-            Public Graphics As System.Drawing.Graphics
-            Public Size As Size
+            Friend Graphics As System.Drawing.Graphics
+            Friend Size As Size
         End Class
 
         Public ReadOnly Viewports As New List(Of Viewport)
@@ -686,7 +686,10 @@ Namespace devDept.Eyeshot
             reader.DoWork()
         End Sub
 
+        ''' <summary>Turns the camera to the view: Top looks down the Z axis, Trimetric is the designer's start view.</summary>
         Public Sub SetView(view As viewType, Optional zoomFit As Boolean = False, Optional animate As Boolean = False)
+            If view = viewType.Top Then Camera.Rotation = New Quaternion(0, 0, 0, 1)
+            If view = viewType.Trimetric Then Camera.Rotation = New Quaternion(0.08682408883346517, 0.15038373318043533, 0.492403876506104, 0.8528685319524434)
             If zoomFit Then Me.ZoomFit()
         End Sub
 

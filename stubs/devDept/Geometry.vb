@@ -61,18 +61,6 @@ Namespace devDept.Geometry
             Y = p.Y
             Z = p.Z
         End Sub
-
-        Public Shared Operator +(a As Point3D, b As Point3D) As Point3D
-            Return New Point3D(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
-        End Operator
-
-        Public Shared Operator -(a As Point3D, b As Point3D) As Point3D
-            Return New Point3D(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
-        End Operator
-
-        Public Overrides Function ToString() As String
-            Return X & ", " & Y & ", " & Z
-        End Function
     End Class
 
     Public Class Vector3D
@@ -179,7 +167,7 @@ Namespace devDept.Geometry
 
     ''' <summary>A 4x4 affine transformation (row-major).</summary>
     Public Class Transformation
-        Public Matrix(3, 3) As Double
+        Friend Matrix(3, 3) As Double
 
         Public Sub New()
             For i As Integer = 0 To 3
@@ -270,9 +258,9 @@ Namespace devDept.Geometry
     End Class
 
     Public Class IndexTriangle
-        Public V1 As Integer
-        Public V2 As Integer
-        Public V3 As Integer
+        Friend V1 As Integer
+        Friend V2 As Integer
+        Friend V3 As Integer
 
         Public Sub New(v1 As Integer, v2 As Integer, v3 As Integer)
             Me.V1 = v1

@@ -58,7 +58,7 @@ Namespace devDept.Graphics
             Primary
         End Enum
 
-        Public ReadOnly Colors As Color()
+        Friend ReadOnly Colors As Color()
 
         Public Sub New(colors As Color())
             Me.Colors = colors

@@ -9,7 +9,7 @@ Namespace devDept.Eyeshot.Labels
         Public Text As String
         Public Color As Color
         Public Visible As Boolean = True
-        Public Selected As Boolean
+        Friend Selected As Boolean
         Public Selectable As Boolean = True
     End Class
 
