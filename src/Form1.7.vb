@@ -208,8 +208,8 @@ Partial Public Class Form1
 
         plfall_Progressbar.Text = "... " & System.IO.Path.GetFileName(plfall_sModelFile) & " ..."
 
-        ' The comparison is case-insensitive through UCase. The .pla branch returns right away, so
-        ' it skips the placeholder check below and resets the cursor and language itself.
+        ' The comparison is case-insensitive through UCase. The .pla branch resets the cursor and
+        ' language itself and then falls through to the placeholder check below.
         If UCase(sDateiNamen(UBound(sDateiNamen))) = "PLA" Then
             FormSettings.TCSettings.TabPages("Tab_plfsim").Enabled = True
             FormSettings.TCSettings.TabPages("Tab_plfmod").Enabled = False
@@ -220,7 +220,6 @@ Partial Public Class Form1
             pla_OpenFile(plfall_sModelFile, bAutoMode)
             Call Sprachumstellung()
             Me.Cursor = Cursors.Default
-            Exit Sub
         End If
 
         ' Only the simulation branch shows the progress bar, and it is hidden again whether or not
@@ -394,10 +393,11 @@ Partial Public Class Form1
             End If
         End If
 
-        ' Reached after a failed open or an extension that matches no branch; a placeholder scene
-        ' is shown so the viewport is not blank.
+        ' Reached after a failed open or an extension that matches no branch; the program goes
+        ' back to its no-file state and a placeholder scene is shown so the viewport is not blank.
         If VP.Entities.Count < 1 Then
             StatusText = ""
+            Reset_All()
             plfall_ShowDummy()
             VP.ZoomFit()
             VP.Invalidate()      'Aktualisierung der Grafik

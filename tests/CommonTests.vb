@@ -37,6 +37,21 @@ Public Class CommonTests
         Assert.Equal(140.0, f.plfall_ResultLinks(2).Frequency)
     End Sub
 
+    ''' <summary>C2: a refused file (first line not VERTEX) leaves the no-file state of the start, so the side menu's Open works on.</summary>
+    <Fact>
+    Public Sub RefusedFileLeavesNoFileState()
+        Dim sDir As String = App.TempDir()
+        Dim sGood As String = CommonFiles.WritePlfsim(sDir)
+        Dim f As Form1 = App.Open(sGood)
+        Dim sBad As String = Path.Combine(sDir, "bad.pla")
+        File.WriteAllText(sBad, "VERTEXX")
+        f.plfall_Oeffnen(sBad, False)
+        Assert.Equal(Form1.eDisplaymode.None, f.plfall_iDisplayMode)
+        CommonFiles.AnswerFileDialog(sGood)
+        f.TSMSide_Open.PerformClick()
+        Assert.Equal(Form1.eDisplaymode.plfsim, f.plfall_iDisplayMode)
+    End Sub
+
     ''' <summary>C4: opening the dialog changes nothing; a control takes effect at once; OK and closing the window persist.</summary>
     <Fact>
     Public Sub SettingsApplyAtOnceAndPersist()
