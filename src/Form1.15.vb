@@ -182,7 +182,7 @@ Partial Public Class Form1
                     VP.Entities.Add(aMesh, aColor)
                     iMeshGroup = iMeshGroup + 1
 
-                    VP.Entities(VP.Entities.Count - 1).Visible = True
+                    VP.Entities(VP.Entities.Count - 1).Visible = pla_arrGroups(iTriangleGroup).bShow
 
                     '*****************************
                     ' ORGINAL EDGES
@@ -337,6 +337,7 @@ Partial Public Class Form1
 
                         For i = istart To VP.Entities.Count - 1
                             VP.Entities.Item(i).Selectable = False
+                            VP.Entities.Item(i).Visible = pla_arrGroups(iTriangleGroup).bShow
                         Next
 
                     Else

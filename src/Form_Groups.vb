@@ -91,10 +91,13 @@ Public Class Form_Groups
             Case Form1.eDisplaymode.pla, Form1.eDisplaymode.plfsim
                 Form1.pla_arrGroups(e.RowIndex).bShow = bShow
                 ' The FE mesh and its edges are drawn per group by bShow; the undeformed lines and
-                ' the beam caps are rebuilt from it.
+                ' the beam caps are rebuilt from it. In pla mode the group meshes and bars are
+                ' rebuilt for the shown result.
                 If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfsim Then
                     Form1.plfsim_Set_Undeformed_Structure()
                     Form1.plfsim_AddBeamCaps()
+                Else
+                    Form1.plfsim_Mesh_Show_Result(Form1.plfsim_iresult, 1, False, False)
                 End If
 
             Case Form1.eDisplaymode.plfmod, Form1.eDisplaymode.plftda

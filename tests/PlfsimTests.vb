@@ -33,6 +33,15 @@ Public Class PlfsimTests
         PF.Raise(f, "VP_KeyDown", New KeyEventArgs(Keys.Delete))
     End Sub
 
+    ''' <summary>Unticks a part in the Groups window as a click on its tick box does.</summary>
+    Private Shared Sub Untick(iRow As Integer)
+        Dim g = Forms.Form_Groups
+        g.DG_Groups.CurrentCell = g.DG_Groups.Rows(iRow).Cells(0)
+        g.DG_Groups.BeginEdit(False)
+        CType(g.DG_Groups.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = False
+        g.GetType().GetMethod("DG_Groups_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {g.DG_Groups, New DataGridViewCellEventArgs(0, iRow)})
+    End Sub
+
     <Fact>
     Public Sub P1_PlaShowsGroupsResultsBeamsAndEdges_AndSaveConvertsIt()
         Dim s As String = PF.WritePla(App.TempDir())
@@ -119,12 +128,21 @@ Public Class PlfsimTests
         Dim r = Forms.Form_Results
         r.GetType().GetMethod("DG_Results_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r, {r.DG_Results, New DataGridViewCellEventArgs(0, 2)})
         Assert.Equal(2, f.plfsim_iresult)
-        Dim g = Forms.Form_Groups
-        g.DG_Groups.CurrentCell = g.DG_Groups.Rows(1).Cells(0)
-        g.DG_Groups.BeginEdit(False)
-        CType(g.DG_Groups.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = False
-        g.GetType().GetMethod("DG_Groups_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {g.DG_Groups, New DataGridViewCellEventArgs(0, 1)})
+        Untick(1)
         Assert.Equal({True, False, True}, f.pla_arrGroups.Select(Function(x) x.bShow))
+    End Sub
+
+    ''' <summary>C16 in pla mode: unticking a part hides its mesh or its bars, also when the next result is shown.</summary>
+    <Fact>
+    Public Sub C16_UntickingHidesAPlaPart()
+        Dim s As String = PF.WritePla(App.TempDir())
+        Dim f As Form1 = App.Start()
+        PF.German(Sub() f.plfall_Oeffnen(s, False))
+        Untick(1)
+        Untick(2)
+        Assert.Equal({True, False, False, False}, f.VP.Entities.Select(Function(e) e.Visible))
+        f.plfsim_ResultClicked(1)
+        Assert.Equal({True, False, False, False}, f.VP.Entities.Select(Function(e) e.Visible))
     End Sub
 
     <Fact>
