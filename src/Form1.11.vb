@@ -139,6 +139,7 @@ Partial Public Class Form1
                     ReDim plfsrf_Normals(4 * (iAnzQuads + VBOAnzahlFurUmrisse) - 1)
                 End If
             Catch ex As Exception
+                ReDim plfsrf_VBOVertexData(0)
                 If plfall_iLanguage = eLanguage.Deutsch Then
                     ErrMsg = "Der vorhandene Speicher reicht zum Öffnen der Datei nicht aus." + vbCrLf + vbCrLf +
                             "Die Datei kann eventuell mit verringerter Auflösung erfolgreich" + vbCrLf +
@@ -205,7 +206,7 @@ Partial Public Class Form1
                     vy1 = z3 - z4
                     vz1 = x1 - x2
                     vx2 = z2 - z4
-                    nx2 = vx1 * (vx2 + vy1)
+                    nx2 = vx1 * vx2
                     ny2 = vy1 * vz1
                     nz2 = -vx1 * vz1
                     L2 = Math.Sqrt(nx2 * nx2 + ny2 * ny2 + nz2 * nz2)
@@ -533,7 +534,7 @@ Partial Public Class Form1
                 plfsrf_Points_XYZR(iXYZR + 1) = plfsrf_Points(i + 1)
                 ' Example: z = -5, deformation factor 10, ZSkalierung 2 and MaxZ 1 give 5 / 10 * 2
                 ' + 1 = 2. The fourth field is 0.
-                plfsrf_Points_XYZR(iXYZR + 2) = -1 * plfsrf_Points(i + 2) / plfsrf_iDeformationFactor * plfsrf_ZSkalierung + plfsrf_ZSkalierung_MaxZ
+                plfsrf_Points_XYZR(iXYZR + 2) = plfsrf_Points(i + 2) / (Faktor * 256 * 256) * plfsrf_ZSkalierung + plfsrf_ZSkalierung_MaxZ
                 plfsrf_Points_XYZR(iXYZR + 3) = 0
                 iXYZR = iXYZR + 4
             Next i
