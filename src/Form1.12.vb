@@ -354,7 +354,7 @@ Partial Public Class Form1
                 ny1y = a3z - a4z
                 ny1z = a1x - a2x
                 ny2x = a2z - a4z
-                lnx = ny1x * (ny2x + ny1y)
+                lnx = ny1x * ny2x
                 lny = ny1y * ny1z
                 lnz = -ny1x * ny1z
                 n2 = Sqrt(lnx * lnx + lny * lny + lnz * lnz)
