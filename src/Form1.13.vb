@@ -81,7 +81,7 @@ Partial Public Class Form1
 
         ' The first line must be exactly "VERTEX". This check is case-sensitive, while later
         ' section headers are compared through UCase.
-        If tmpstring <> "VERTEX" Then Exit Sub
+        If tmpstring <> "VERTEX" Then reader.Close() : Exit Sub
 
         tmpstring = reader.ReadLine()
 
@@ -105,6 +105,7 @@ Partial Public Class Form1
 
         ' The first pass only counts. It finds the TRI and LIN lines, the SOLUTION headers, the
         ' GROUP headers and the highest vertex number, not the number of vertices.
+        Try
         While Not tmpstring Is Nothing
 
             If tmpstring <> "" Then
@@ -141,7 +142,9 @@ Partial Public Class Form1
 
             tmpstring = reader.ReadLine()
         End While
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
 
         ' Entries 0 to plavcount exist. Index 0 and any unused number keep Nr = 0 and are dropped
         ' when the compact buffers are built.
@@ -170,12 +173,13 @@ Partial Public Class Form1
         reader = New StreamReader(sFile)
         tmpstring = reader.ReadLine()
 
-        If tmpstring <> "VERTEX" Then Exit Sub
+        If tmpstring <> "VERTEX" Then reader.Close() : Exit Sub
 
         tmpstring = reader.ReadLine()
         binpVERTEX = True
 
         ' The second pass reads coordinates only and stops at the first GROUP header.
+        Try
         While Not tmpstring Is Nothing
 
             If tmpstring <> "" Then
@@ -199,7 +203,9 @@ Partial Public Class Form1
 
             tmpstring = reader.ReadLine()
         End While
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
 
 
         '###################################################################################################
@@ -228,6 +234,7 @@ Partial Public Class Form1
         pla_arrBalkendurchmesser.Clear()
         pla_arrBalkendurchmesser.Add(0.0F)
 
+        Try
         While Not tmpstring Is Nothing
             If tmpstring <> "" Then
                 If UCase(tmpstring) = "GROUP" Then
@@ -304,7 +311,9 @@ Partial Public Class Form1
         ReDim Preserve plaGroup.V2(plaiTriangles)
         ReDim Preserve plaGroup.V3(plaiTriangles)
         pla_Groups(plaiGroup) = plaGroup
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
 
 
         '###################################################################################################
@@ -319,6 +328,7 @@ Partial Public Class Form1
         plaiTriangles = -1
         plfsim_bhasStressValues = False
 
+        Try
         While Not tmpstring Is Nothing
             If tmpstring <> "" Then
                 If tmpstring = "SOLUTION" Then
@@ -353,7 +363,9 @@ Partial Public Class Form1
             End If
             tmpstring = reader.ReadLine()
         End While
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
 
         '###################################################################################
         'Anzahl der Nr.0 ausrechnen
