@@ -36,8 +36,8 @@ Partial Public Class Form1
     End Function
 
     Sub plfpla_Beams_to_Triangles()
-        ' Fewer than 8 entries means fewer than two beams, and nothing is added then.
-        If pla_arrBeams.Count < 8 Then Exit Sub
+        ' Fewer than 4 entries means no complete beam, and nothing is added then.
+        If pla_arrBeams.Count < 4 Then Exit Sub
 
         Dim pla_sngRadius As Single
 
