@@ -353,7 +353,7 @@ Partial Public Class Form1
                         ' then stored as a magnitude and an Atan2 phase in radians (-π..π]. With
                         ' resX 3 and resY 4 the magnitude is 5 and the phase ≈ 0.927.
                         Dim resX As Double = plfsrf_HT(w * 13 + 1) + plfsrf_HT(w * 13 + 4)
-                        Dim resY As Double = plfsrf_HT(w * 13 + 7) + plfsrf_HT(w * 13 + plfsrf_Punktgroesse)
+                        Dim resY As Double = plfsrf_HT(w * 13 + 7) + plfsrf_HT(w * 13 + 10)
                         Dim resLaenge As Double = System.Math.Sqrt(resX * resX + resY * resY)
                         Dim resPhase As Double = Math.Atan2(resY, resX)
 
@@ -518,7 +518,7 @@ Partial Public Class Form1
                 If plfsrf_ColorExponent < 1 Then plfsrf_ColorExponent = 1
 
                 If plfall_bShowProgress Then
-                    plfall_Progressbar.Value = plfsrf_Punktgroesse
+                    plfall_Progressbar.Value = 10
                     VP.Invalidate()
                     Refresh()
                 End If
