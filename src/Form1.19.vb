@@ -271,7 +271,7 @@ Partial Public Class Form1
                         d_z1 = z3_ - z4_
                         d_x2 = fx1 - fx2
                         d_z2 = z2_ - z4_
-                        dx2 = d_y1 * (d_z2 + d_z1)
+                        dx2 = d_y1 * d_z2
                         dy2 = d_z1 * d_x2
                         dz2 = -d_y1 * d_x2
 
