@@ -158,7 +158,7 @@ Partial Public Class Form1
         ' Stable regroup: groups are laid out in ascending index, and each group keeps its
         ' internal order. Both values of a pair share a group, so pairs stay adjacent. The
         ' EdgeStart/EdgeEnde scan below relies on these contiguous blocks.
-        For i = 0 To UBound(pla_arrGroups)  'Neu sortieren nach pla_arrEdges_ID_Group und beim Sortieren die GruppenID merken.
+        For i = -1 To UBound(pla_arrGroups)  'Neu sortieren nach pla_arrEdges_ID_Group und beim Sortieren die GruppenID merken.
             For ed = 0 To UBound(pla_arrEdges)
                 If pla_arrEdges_ID_Group(ed) = i Then
                     ep0(new_i) = pla_arrEdges(ed)
@@ -362,9 +362,11 @@ Partial Public Class Form1
 
         If plfsim_iSelfWeightFrameDirection = -1 Then
             'die vorherige Sequenz abspielen. Interpolationsnummer und Richtung ändert sich. Richtung geht jetzt vorwärts.
-            plfsim_iSelfWeightInterpolationNumber = number_interpolation_cycles - plfsim_iSelfWeightInterpolationNumber
+            If plfsim_iSelfWeightInterpolationNumber > 0 Then
+                plfsim_iSelfWeightInterpolationNumber = number_interpolation_cycles - plfsim_iSelfWeightInterpolationNumber
+                plfsim_iSelfWeightFrameNumber = plfsim_iSelfWeightFrameNumber - 1
+            End If
             plfsim_iSelfWeightFrameDirection = 1
-            plfsim_iSelfWeightFrameNumber = plfsim_iSelfWeightFrameNumber - 1
         End If
         If plfsim_iSelfWeightFrameNumber < 0 Then
             plfsim_iSelfWeightFrameNumber = 0
@@ -465,9 +467,11 @@ Partial Public Class Form1
 
         If plfsim_iSelfWeightFrameDirection = 1 Then
             'die vorherige Sequenz abspielen. Interpolationsnummer und Richtung ändert sich. Richtung geht jetzt rückwärts.
-            plfsim_iSelfWeightInterpolationNumber = number_interpolation_cycles - plfsim_iSelfWeightInterpolationNumber
+            If plfsim_iSelfWeightInterpolationNumber > 0 Then
+                plfsim_iSelfWeightInterpolationNumber = number_interpolation_cycles - plfsim_iSelfWeightInterpolationNumber
+                plfsim_iSelfWeightFrameNumber = plfsim_iSelfWeightFrameNumber + 1
+            End If
             plfsim_iSelfWeightFrameDirection = -1
-            plfsim_iSelfWeightFrameNumber = plfsim_iSelfWeightFrameNumber + 1
         End If
         If plfsim_iSelfWeightFrameNumber < 0 Then
             plfsim_iSelfWeightFrameNumber = 0
