@@ -279,7 +279,11 @@ Partial Public Class Form1
 
         ' Pixel size is twice the clamped value, so the font ranges from 48 to 256 pixels; the
         ' variable is reused for the sidebar icons below.
-        VP.ProgressbarTextFont = New Font("Arial", iSideIconHeight * 2, FontStyle.Regular, GraphicsUnit.Pixel)
+        Static fntProgress As Font
+        Dim fntOld As Font = fntProgress
+        fntProgress = New Font("Arial", iSideIconHeight * 2, FontStyle.Regular, GraphicsUnit.Pixel)
+        VP.ProgressbarTextFont = fntProgress
+        If fntOld IsNot Nothing Then fntOld.Dispose()
 
 
         'Sidebar
