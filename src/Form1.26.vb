@@ -1018,27 +1018,27 @@ Partial Public Class Form1
                                                 For i3 = 0 To plfsim_arrVertexMappingTriangles(arrInnereVertices(i2)).Count - 1
                                                     If arrAbstaende(3 * i3 + 0) = minAbstand Then
                                                         iZielVertex = pla_arrTriangles(3 * plfsim_arrVertexMappingTriangles(arrInnereVertices(i2))(i3) + 0)
-                                                        arrCollapsePairs.Add(iVertex)
-                                                        arrCollapsePairs.Add(iZielVertex)
                                                         If Not arrVertexGesperrt(iVertex \ 3) And Not arrVertexGesperrt(iZielVertex \ 3) Then
+                                                            arrCollapsePairs.Add(iVertex)
+                                                            arrCollapsePairs.Add(iZielVertex)
                                                             bGefunden = True
                                                             Exit For
                                                         End If
                                                     End If
                                                     If arrAbstaende(3 * i3 + 1) = minAbstand Then
                                                         iZielVertex = pla_arrTriangles(3 * plfsim_arrVertexMappingTriangles(arrInnereVertices(i2))(i3) + 1)
-                                                        arrCollapsePairs.Add(iVertex)
-                                                        arrCollapsePairs.Add(iZielVertex)
                                                         If Not arrVertexGesperrt(iVertex \ 3) And Not arrVertexGesperrt(iZielVertex \ 3) Then
+                                                            arrCollapsePairs.Add(iVertex)
+                                                            arrCollapsePairs.Add(iZielVertex)
                                                             bGefunden = True
                                                             Exit For
                                                         End If
                                                     End If
                                                     If arrAbstaende(3 * i3 + 2) = minAbstand Then
                                                         iZielVertex = pla_arrTriangles(3 * plfsim_arrVertexMappingTriangles(arrInnereVertices(i2))(i3) + 2)
-                                                        arrCollapsePairs.Add(iVertex)
-                                                        arrCollapsePairs.Add(iZielVertex)
                                                         If Not arrVertexGesperrt(iVertex \ 3) And Not arrVertexGesperrt(iZielVertex \ 3) Then
+                                                            arrCollapsePairs.Add(iVertex)
+                                                            arrCollapsePairs.Add(iZielVertex)
                                                             bGefunden = True
                                                             Exit For
                                                         End If
@@ -1404,7 +1404,7 @@ Partial Public Class Form1
             plfsim_arrVertexMappingTriangles(i1) = lnMapping3
         Next
 
-        iz = plfsim_iresult * AnzahlVertices * 9
+        iz = plfsim_iresult * AnzahlTriangles * 9
 
         iNummer = 0
         For group_i = 0 To UBound(pla_arrGroups)
@@ -1854,12 +1854,12 @@ Partial Public Class Form1
                     Next
                 End If
             Next
-            If i3 > 2 Then
+            If i3 >= 2 Then
                 pla_arrGroups(iGroup).FEEdgeEnde = i3 - 2
             End If
         Next
         If i3 >= 2 Then
-            ReDim Preserve plfsim_VBOlinesFE(i3 - 2)
+            ReDim Preserve plfsim_VBOlinesFE(i3 - 1)
         End If
 
         ' Bounding Box
