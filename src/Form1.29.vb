@@ -246,6 +246,8 @@ Partial Public Class Form1
 																	pla_arrRingLinien.Add(iGroupID)
 																	iPoint = iPoint_weiter
 																	Exit For
+																Else
+																	Exit For
 																End If
 															End If
 														End If
