@@ -381,7 +381,7 @@ Partial Public Class Form1
             colB = plfmod_Bauteile(m1).colB
             ' The part's position scaled to 0 to 1, used as texture coordinate when per-node
             ' colours are off. Example: with five parts, part 2 gives 2 / 4 = 0.5.
-            s32_VBO_Begin = m1 / (plfmod_Bauteile.Length - 1)
+            s32_VBO_Begin = If(plfmod_Bauteile.Length > 1, m1 / (plfmod_Bauteile.Length - 1), 0)
 
             If plfall_iDisplayMode = eDisplaymode.plftda Then
                 colR = plftda_Graustufe
