@@ -265,6 +265,7 @@ Partial Public Class Form1
         'Die Kurvenpunkte wurden gerade summiert, nun werden sie noch geteilt, damit die Mittelwerte der Schwingungspunkte vorliegen:
         'Mittelwertbildung:
 
+        If SummierteKnoten = 0 Then SummierteKnoten = 1
         For i As Integer = 0 To rxR.Length - 1
             rxR(i) = rxR(i) / SummierteKnoten
             rxI(i) = rxI(i) / SummierteKnoten
@@ -560,7 +561,7 @@ Partial Public Class Form1
     'Schaltet die Animationssteuerung der Prozessvisualisierung an bzw. aktualisiert die Anzeige von Zeit und Frame.
     Public Sub plfsrf_AnimationControl()
         'Der Wert wird beim Zurückkehren aus der Animation wieder hergestellt
-        plfsrf_Drehen_Winkeldarstellung_alterWert = plfsrf_Drehen_Winkeldarstellung
+        If Not plfsrf_bAnimationControl Then plfsrf_Drehen_Winkeldarstellung_alterWert = plfsrf_Drehen_Winkeldarstellung
         If plfsrf_Verfahren = eplfsrfVerfahren.Planfraesen Or plfsrf_Verfahren = eplfsrfVerfahren.Aussendrehen Or
             plfsrf_Verfahren = eplfsrfVerfahren.Innendrehen Or plfsrf_Verfahren = eplfsrfVerfahren.Plandrehen Then
 
