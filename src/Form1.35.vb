@@ -129,6 +129,7 @@ Partial Public Class Form1
 				ReDim plfsrf_Normals(4 * (iVBOSize + iDaten))
 			Catch ex As Exception
 
+				ReDim plfsrf_VBOVertexData(0)
 				Dim strMsg As String
 				If plfall_iLanguage = eLanguage.Deutsch Then
 
