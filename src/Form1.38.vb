@@ -91,9 +91,8 @@ Partial Public Class Form1
 
             plfmod_iVertexLabelCoordinates = VP.GetLabelUnderMouseCursor(e.Location, True)
 
-            ' Colors are reset only when there are two or more labels. A single label keeps
-            ' whatever color it last had.
-            If VP.Labels.Count > 1 Then
+            ' Colors of all labels are reset before the label under the cursor is highlighted.
+            If VP.Labels.Count > 0 Then
                 For i = 0 To VP.Labels.Count - 1
                     VP.Labels(i).Color = System.Drawing.Color.Black
                 Next
@@ -228,11 +227,9 @@ Partial Public Class Form1
                 If plfsrf_Verfahren = eplfsrfVerfahren.Planfraesen Or (plfsrf_Verfahren = eplfsrfVerfahren.Aussendrehen And plfsrf_Drehen_Schnittdarstellung) Or
                    (plfsrf_Verfahren = eplfsrfVerfahren.Innendrehen And plfsrf_Drehen_Schnittdarstellung) Or (plfsrf_Verfahren = eplfsrfVerfahren.Plandrehen And plfsrf_Drehen_Schnittdarstellung) Then
                     '########### Überprüfen, ob sich das Mouse Move Event auf einem Vertex befindet
-                    If plfall_AnimationRunning Then Exit Sub
-                    If plfsrf_bAnimationControl Then Exit Sub
                     ' Hover picking runs only with no button pressed, so it does not compete with
                     ' rotating, panning or dragging.
-                    If e.Button = Windows.Forms.MouseButtons.Middle Or e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right Then Exit Sub
+                    If Not plfall_AnimationRunning And Not plfsrf_bAnimationControl And Not (e.Button = Windows.Forms.MouseButtons.Middle Or e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right) Then
                     Dim ix As Integer = e.X
                     Dim iy As Integer = VP.Height - e.Y 'Die Y-Koordinaten haben im Viewport einen anderen Nullpunkt als das Koordinaten-System der Maus
                     Dim pt_tmp As Point3D
@@ -261,6 +258,7 @@ Partial Public Class Form1
                         Next
                     End If
                     plfsrf_Zeichnen_Joints()
+                    End If
                 End If
             End If
         End If
