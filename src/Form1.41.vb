@@ -228,7 +228,7 @@ Partial Public Class Form1
 
                 ' Zweiter Punkt
                 x2 = ref(iIndex + 9) - ref(iIndex + 0)
-                y2 = ref(iIndex + plfsrf_Punktgroesse) - ref(iIndex + 1)
+                y2 = ref(iIndex + 10) - ref(iIndex + 1)
                 z2 = ref(iIndex + 11) - ref(iIndex + 2)
                 fx = m11 * x2 + m12 * y2 + m13 * z2
                 fy = m21 * x2 + m22 * y2 + m23 * z2
