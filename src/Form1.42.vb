@@ -105,6 +105,12 @@ Partial Public Class Form1
                     'Wenn die Linien nicht angezeigt werden, muss nichts ausgewählt werden
                     plfsim_ActionMode = eActionMode.None
                     MENU_plfsim_DeleteLines.Checked = False
+                    plfall_iProjection = plfsim_iProjection_Backup
+                    Call plfall_Set_Perspective()
+                    VP.Invalidate()
+                    If Form_Groups.Visible Then
+                        Form_Groups.DG_Groups.Enabled = True
+                    End If
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
@@ -130,7 +136,7 @@ Partial Public Class Form1
                     sngPoint1_Y = plfsim_VBOUndeformedLines((i + 1) * 3 + 1)
                     sngPoint1_Z = plfsim_VBOUndeformedLines((i + 1) * 3 + 2)
                     Dim new_Line As New devDept.Eyeshot.Entities.Line(sngPoint0_X, sngPoint0_Y, sngPoint0_Z, sngPoint1_X, sngPoint1_Y, sngPoint1_Z)              'Linienelement erstellen
-                    new_Line.LineWeightMethod = devDept.Eyeshot.Entities.colorMethodType.byLayer
+                    new_Line.LineWeightMethod = devDept.Eyeshot.Entities.colorMethodType.byEntity
                     new_Line.LineWeight = 2
                     ' The lines must be selectable, and the filter below is set to Line, or these
                     ' lines cannot be flagged.
