@@ -346,7 +346,7 @@ Partial Public Class Form1
         ' DeleteElements mode leaves the mode.
         If plfsim_ActionMode = eActionMode.None Or plfsim_ActionMode = eActionMode.DeleteElements Then
             If plfall_iDisplayMode <> eDisplaymode.plfsim Then
-                Dim sMeldung As String = MENU_plfsim_DeleteLines.Text + vbCrLf
+                Dim sMeldung As String = MENU_plfsim_DeleteElements.Text + vbCrLf
                 If plfall_iLanguage = eLanguage.Deutsch Then
                     sMeldung += "ist nur möglich bei *.plfsim-Dateien"
                 Else
@@ -390,6 +390,12 @@ Partial Public Class Form1
                 If ausgewaehlteGruppe = -1 Then
                     plfsim_ActionMode = eActionMode.None
                     MENU_plfsim_DeleteElements.Checked = False
+                    plfall_iProjection = plfsim_iProjection_Backup
+                    plfall_Set_Perspective()
+                    VP.Invalidate()
+                    If Form_Groups.Visible = True Then
+                        Form_Groups.DG_Groups.Enabled = True
+                    End If
                     Exit Sub
                 End If
 
