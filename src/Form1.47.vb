@@ -94,6 +94,12 @@ Partial Public Class Form1
                 If sel_Group = -1 Then
                     plfsim_ActionMode = eActionMode.None
                     MENU_plfsim_SwitchElementNormals.Checked = False
+                    plfall_iProjection = plfsim_iProjection_Backup
+                    plfall_Set_Perspective()
+                    VP.Invalidate()
+                    If Form_Groups.Visible Then
+                        Form_Groups.DG_Groups.Enabled = True
+                    End If
                     Exit Sub
                 End If
                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -163,7 +169,7 @@ Partial Public Class Form1
                     y2 = plfsim_VBOUndeformedLines(3 * (j + 1) + 1)
                     z2 = plfsim_VBOUndeformedLines(3 * (j + 1) + 2)
                     ln = New Line(x1, y1, z1, x2, y2, z2)
-                    ln.LineWeightMethod = colorMethodType.byLayer
+                    ln.LineWeightMethod = colorMethodType.byEntity
                     ln.LineWeight = 3.0F
                     ln.Selectable = True
                     VP.Entities.Add(ln, System.Drawing.Color.Yellow)
