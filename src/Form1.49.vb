@@ -676,8 +676,8 @@ Partial Public Class Form1
                 For j = 0 To resultFramesNo
                     pla_arrResults(resultsStart + j).Name = reader.ReadString()
                     pla_arrResults(resultsStart + j).isStatic = reader.ReadInt32()
-                    pla_arrResults(resultsStart + j).ResultStart = reader.ReadInt32()
-                    pla_arrResults(resultsStart + j).ResultEnde = reader.ReadInt32()
+                    pla_arrResults(resultsStart + j).ResultStart = pla_arrResultData.Length + reader.ReadInt32()
+                    pla_arrResults(resultsStart + j).ResultEnde = pla_arrResultData.Length + reader.ReadInt32()
                     pla_arrResults(resultsStart + j).MaxDeformation = reader.ReadDouble()
                     pla_arrResults(resultsStart + j).bShallBeDeleted = False
                 Next
