@@ -22,7 +22,7 @@ Partial Public Class Form1
            (plfsim_ActionMode = eActionMode.MoveVertices) Then
 
             If plfall_iDisplayMode <> eDisplaymode.plfsim Then
-                Dim sMSG As String = MENU_plfsim_AddLines.Text + vbNewLine
+                Dim sMSG As String = MENU_plfsim_MoveVertices.Text + vbNewLine
                 If plfall_iLanguage = eLanguage.Deutsch Then
                     sMSG = sMSG + "ist nur möglich bei *.plfsim-Dateien"
                 Else
@@ -83,6 +83,17 @@ Partial Public Class Form1
                 If iGroup = -1 Then
                     plfsim_ActionMode = eActionMode.None
                     MENU_plfsim_MoveVertices.Checked = False
+
+                    plfsim_sngAmplification = plfsim_sngAmplification_Backup
+                    plfsim_sngAmplification_old = plfsim_sngAmplification_Backup
+                    plfall_iProjection = plfsim_iProjection_Backup
+                    plfall_Set_Perspective()
+                    plfsim_Mesh_Show_Result(plfsim_iresult, 1, False, False)
+                    VP.Invalidate()
+
+                    If Form_Groups.Visible = True Then
+                        Form_Groups.DG_Groups.Enabled = True
+                    End If
                 Else
 
                     ' Everything from this index onwards is removed when the mode is left. That
@@ -560,7 +571,7 @@ Partial Public Class Form1
            (plfsim_ActionMode = eActionMode.MeasureDistance) Then
 
             If plfall_iDisplayMode <> eDisplaymode.plfsim Then
-                Dim sMSG As String = MENU_plfsim_AddLines.Text + vbNewLine
+                Dim sMSG As String = MENU_plfsim_MeasureDistance.Text + vbNewLine
                 If plfall_iLanguage = eLanguage.Deutsch Then
                     sMSG = sMSG + "ist nur möglich bei *.plfsim-Dateien"
                 Else
@@ -636,8 +647,6 @@ Partial Public Class Form1
                         VP.Entities.RemoveAt(intI)
                     End If
                 Next
-
-                VP.Entities.RemoveAt(VP.Entities.Count - 1)
 
                 VP.Invalidate()
 
