@@ -497,7 +497,7 @@ Partial Public Class Form1
         plftemp_CurrentTemperatures(7) = GetTemperatureFromArray(plftemp_Temperature008, sngTime)
         plftemp_CurrentTemperatures(8) = GetTemperatureFromArray(plftemp_Temperature009, sngTime)
         plftemp_CurrentTemperatures(9) = GetTemperatureFromArray(plftemp_Temperature010, sngTime)
-        plftemp_CurrentTemperatures(plfsrf_Punktgroesse) = GetTemperatureFromArray(plftemp_Temperature011, sngTime)
+        plftemp_CurrentTemperatures(10) = GetTemperatureFromArray(plftemp_Temperature011, sngTime)
         plftemp_CurrentTemperatures(11) = GetTemperatureFromArray(plftemp_Temperature012, sngTime)
         plftemp_CurrentTemperatures(12) = GetTemperatureFromArray(plftemp_Temperature013, sngTime)
         plftemp_CurrentTemperatures(13) = GetTemperatureFromArray(plftemp_Temperature014, sngTime)
