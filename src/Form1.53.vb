@@ -63,10 +63,13 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             Else
-                ' With no dialog, the target is derived from the current path. Replace matches
-                ' case-sensitively and acts on every ".pla" in the whole path, not only the
-                ' extension.
-                plfall_sModelFile = Replace(plfall_sModelFile, ".pla", ".plfsim") 'Ersetze pla durch plfsim
+                ' With no dialog, the target is derived from the current path. A ".pla" extension,
+                ' in any case, is swapped for ".plfsim"; other paths keep the plain replace.
+                If UCase(Strings.Right(plfall_sModelFile, 4)) = ".PLA" Then
+                    plfall_sModelFile = Strings.Left(plfall_sModelFile, Len(plfall_sModelFile) - 4) & ".plfsim" 'Ersetze pla durch plfsim
+                Else
+                    plfall_sModelFile = Replace(plfall_sModelFile, ".pla", ".plfsim") 'Ersetze pla durch plfsim
+                End If
             End If
 
             Me.Cursor = Cursors.WaitCursor

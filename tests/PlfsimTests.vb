@@ -79,6 +79,10 @@ Public Class PlfsimTests
         Assert.Equal(2 * 12, f.pla_arrGroups(2).EdgeEnde - f.pla_arrGroups(2).EdgeStart + 2)
         Assert.Equal({"0-1", "0-3", "1-2", "2-5", "3-4", "4-5"}, Edges(f, 0))
         Assert.Equal({"3-4", "3-6", "4-7", "6-7"}, Edges(f, 1))
+        ' Only the extension is swapped, not a ".pla" in a folder name.
+        Dim u As String = PF.WritePla(Directory.CreateDirectory(Path.Combine(App.TempDir(), "Versuch.plan")).FullName)
+        PF.German(Sub() f.plfall_Oeffnen(u, True))
+        Assert.Equal(Path.ChangeExtension(u, ".plfsim"), f.plfall_sModelFile)
     End Sub
 
     <Fact>
