@@ -168,6 +168,7 @@ Partial Public Class Form1
                 ReDim plfsrf_Normals(4 * (iNumVertices_Oberflaechen + iNumNAN_Stege))
             End If
         Catch ex As Exception
+            ReDim plfsrf_VBOVertexData(0)
             'out Of memory
             If plfall_iLanguage = eLanguage.Deutsch Then
                 sMeldung = "Der vorhandene Speicher reicht zum Öffnen der Datei nicht aus." & vbNewLine _
@@ -1000,8 +1001,8 @@ Partial Public Class Form1
             iK_6_2set0 = iK_6_2set0 + 6
 
             plfsrf_VBOOutlines((iK_6_2set0 + 2)) = plfsrf_X_X(plfsrf_X_X.Length - 1)
-            plfsrf_VBOOutlines((iK_6_2set0 + 1)) = (plfsrf_ZSoll(0) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Beginn)) * plfsrf_COS_TH(iY_Beginn)
-            plfsrf_VBOOutlines((iK_6_2set0 + 0)) = (plfsrf_ZSoll(0) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Beginn)) * plfsrf_SIN_TH(iY_Beginn)
+            plfsrf_VBOOutlines((iK_6_2set0 + 1)) = (plfsrf_ZSoll(iNumAnz_Oberflaechen) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Beginn)) * plfsrf_COS_TH(iY_Beginn)
+            plfsrf_VBOOutlines((iK_6_2set0 + 0)) = (plfsrf_ZSoll(iNumAnz_Oberflaechen) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Beginn)) * plfsrf_SIN_TH(iY_Beginn)
 
             plfsrf_VBOOutlines((iK_6_2set0 + 5)) = plfsrf_X_X(plfsrf_X_X.Length - 1)
             plfsrf_VBOOutlines((iK_6_2set0 + 4)) = H_Nullpunkt * plfsrf_COS_TH(iY_Beginn)
@@ -1010,8 +1011,8 @@ Partial Public Class Form1
             iK_6_2set0 = iK_6_2set0 + 6
 
             plfsrf_VBOOutlines((iK_6_2set0 + 2)) = plfsrf_X_X(plfsrf_X_X.Length - 1)
-            plfsrf_VBOOutlines((iK_6_2set0 + 1)) = (plfsrf_ZSoll(0) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Ende + 1)) * plfsrf_COS_TH(iY_Ende + 1)
-            plfsrf_VBOOutlines((iK_6_2set0 + 0)) = (plfsrf_ZSoll(0) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Ende + 1)) * plfsrf_SIN_TH(iY_Ende + 1)
+            plfsrf_VBOOutlines((iK_6_2set0 + 1)) = (plfsrf_ZSoll(iNumAnz_Oberflaechen) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Ende + 1)) * plfsrf_COS_TH(iY_Ende + 1)
+            plfsrf_VBOOutlines((iK_6_2set0 + 0)) = (plfsrf_ZSoll(iNumAnz_Oberflaechen) + Z_Verschiebung + d * plfsrf_Z_DR(iNumAnz_Oberflaechen * iLen_TH + iY_Ende + 1)) * plfsrf_SIN_TH(iY_Ende + 1)
 
             plfsrf_VBOOutlines((iK_6_2set0 + 5)) = plfsrf_X_X(plfsrf_X_X.Length - 1)
             plfsrf_VBOOutlines((iK_6_2set0 + 4)) = H_Nullpunkt * plfsrf_COS_TH(iY_Ende + 1)
@@ -1422,7 +1423,7 @@ Partial Public Class Form1
         UndeformedOutline.Selectable = False
         DeformedOutline.Selectable = False
         XScaleSRF.Selectable = False
-        XScaleSRF.Selectable = False
+        YScaleSRF.Selectable = False
         Forces.Selectable = True
 
         ' The order of these Adds fixes the positions used below: 2 is the undeformed outline, 3
