@@ -84,6 +84,8 @@ Public Class FormDiscreteGPU
                     ' skips it, so no second prompt appears.
                     CheckBox_ShowGPUInfo.Checked = True
             End Select
+        Else
+            Form1.plfall_bCheckDiscreteGPU = True
         End If
     End Sub
 
