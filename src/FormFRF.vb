@@ -729,7 +729,7 @@ Public Class FormFRF
         If Form1.plfmod_sngFrequenz < ChartFRF.ChartAreas(0).AxisX.Minimum Or _
             Form1.plfmod_sngFrequenz > ChartFRF.ChartAreas(0).AxisX.Maximum Then
 
-            Form1.plfmod_iFrequenz = plfmod_Finde_Index_zu_Frequenz(CSng(ChartFRF.ChartAreas(0).AxisX.Maximum - ChartFRF.ChartAreas(0).AxisX.Minimum))
+            Form1.plfmod_iFrequenz = plfmod_Finde_Index_zu_Frequenz(CSng((ChartFRF.ChartAreas(0).AxisX.Maximum + ChartFRF.ChartAreas(0).AxisX.Minimum) / 2))
 
         End If
 
@@ -1186,9 +1186,9 @@ Public Class FormFRF
 
             ' The X interval is chosen by span: up to 50 gives 10, up to 100 gives 20, up to 400
             ' gives 50, up to 800 gives 100, up to 1000 gives 200, up to 2000 gives 500, up to
-            ' 5000 gives 1000. Later tests overwrite earlier ones.
+            ' 5000 gives 1000, and larger spans also give 1000. Later tests overwrite earlier ones.
             d5 = x2 - x1
-            If d5 <= 5000 Then d2 = 1000
+            d2 = 1000
             If d5 <= 2000 Then d2 = 500
             If d5 <= 1000 Then d2 = 200
             If d5 <= 800 Then d2 = 100
@@ -1572,6 +1572,7 @@ Public Class FormFRF
             pn.Width = 2
             ptp = ChartFRF.FindForm().PointToClient(Me.PointToScreen(ChartFRF.Location))
             e.Graphics.DrawRectangle(pn, ex1, ey1, Math.Abs(ex2 - ex1), Math.Abs(ey2 - ey1))
+            pn.Dispose()
         End If
 
     End Sub
