@@ -769,57 +769,57 @@ Public Class FormForces
       xInter = 0.5
       ' Sub-second steps divide first, so the rounding works in units of xInter. Example: a range
       ' of 0.3 with x1 = 0.04 and x2 = 0.34 gives 0 and 0.4 with an interval of 0.1.
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.5 And range < 1 Then
       xInter = 0.2
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.2 And range < 0.5 Then
       xInter = 0.1
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.1 And range < 0.2 Then
       xInter = 0.05
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.05 And range < 0.1 Then
       xInter = 0.02
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.02 And range < 0.05 Then
       xInter = 0.01
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.01 And range < 0.02 Then
       xInter = 0.005
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.005 And range < 0.01 Then
       xInter = 0.002
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.002 And range < 0.005 Then
       xInter = 0.001
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.001 And range < 0.002 Then
       xInter = 0.0005
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
     If range >= 0.0005 And range < 0.001 Then
       xInter = 0.0002
-      x1 = ((CType(x1 / xInter, Long)) \ 1) * xInter
+      x1 = Math.Floor(x1 / xInter) * xInter
       posi_x2 = (((CType(posi_x2 / xInter, Long)) \ 1) + 1) * xInter
     End If
 
@@ -1059,8 +1059,9 @@ Public Class FormForces
     If e.Button = MouseButtons.Left And Not bZoomenaufAuswahl Then
       Cursor.Clip = Rectangle.Empty
       Me.Cursor = Cursors.Default
-      ' iframe holds the frame last chosen by plfsrf_SetzeZeitbalken during the drag. The main
+      ' iframe is set by plfsrf_SetzeZeitbalken at the release point. The main
       ' view jumps to it before the animation state is restored.
+      plfsrf_SetzeZeitbalken(e.X, e.Y)
       Form1.plfsrf_iFrameNumber = iframe
       Form1.plfsrf_Animation_ZeichneFrame(True, False)
       If plfsrf_bStartAnimationAgain Then
@@ -1523,6 +1524,7 @@ Public Class FormForces
       Dim pChartRelativ As System.Drawing.Point
       pChartRelativ = ChartForces.FindForm().PointToClient(Me.PointToScreen(ChartForces.Location))
       e.Graphics.DrawRectangle(myPen_Black, CInt(ex1), CInt(ey1), Math.Abs(ex2 - ex1), Math.Abs(ey2 - ey1))
+      myPen_Black.Dispose()
     End If
   End Sub
   ''' <summary>
@@ -1560,9 +1562,9 @@ Public Class FormForces
         outputstring = outputstring & Kraefte(2) * kraftskalierung & vbCrLf
       End If
     Next
-    ' Clipboard.SetText throws on an empty string, which is what the loop produces when no frame
+    ' Clipboard.SetText throws on an empty string, so nothing is copied when no frame
     ' has data.
-    Clipboard.SetText(outputstring)
+    If outputstring.Length > 0 Then Clipboard.SetText(outputstring)
 
   End Sub
   ''' <summary>
