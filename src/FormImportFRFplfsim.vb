@@ -227,7 +227,7 @@ Public Class FormImportFRFplfsim
             ' Phase rows are matched to amplitude rows by order (counter i), not by frequency. The
             ' arrays are not grown here, so this file must have no more valid rows than the
             ' amplitude file.
-            Dim sr As System.IO.StreamReader = New System.IO.StreamReader(TB_Phase.Text)
+            Using sr As System.IO.StreamReader = New System.IO.StreamReader(TB_Phase.Text)
             sline = sr.ReadLine()
             Do While (Not sline Is Nothing)
                 If Not Trim(sline) = "" Then
@@ -283,7 +283,7 @@ Public Class FormImportFRFplfsim
             Loop
 
             'Schliessen des StreamReader-Objekts
-            sr.Close()
+            End Using
         End If
 
 
