@@ -203,7 +203,7 @@ Partial Public Class FormSettings
             ComboBox_FEAColors.Items.Add("Pastel")
             ComboBox_FEAColors.Items.Add("renlania (log)")
             ComboBox_FEAColors.Items.Add("Iso (log)")
-            ComboBox_FEAColors.Items.Add("Pastell (log)")
+            ComboBox_FEAColors.Items.Add("Pastel (log)")
             ' The six entries are in the same order as the German list, so the stored index
             ' selects the same scale after a language switch.
             ComboBox_FEAColors.SelectedIndex = My.Forms.Form1.plfsim_iColorScale
