@@ -359,8 +359,11 @@ Public Class Form_FRFLinking_plfsim
             If sResultName.Contains("HZ") Then
 
                 'Frequenz aus Name auslesen
-                sResultName = Trim(Replace(sResultName, "HZ", ""))
-                dStartFrequency = CDbl(sResultName)
+                sResultName = Replace(Trim(Replace(sResultName, "HZ", "")), ",", ".")
+                If Not Double.TryParse(sResultName, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dStartFrequency) Then
+                    sResultName = ""
+                    dStartFrequency = 0.0
+                End If
 
             Else
 
