@@ -134,7 +134,7 @@ Partial Class Form_Info
         Me.GroupBox_File.Size = New System.Drawing.Size(474, 123)
         Me.GroupBox_File.TabIndex = 10
         Me.GroupBox_File.TabStop = False
-        Me.GroupBox_File.Text = "Graphics"
+        Me.GroupBox_File.Text = "File"
         '
         'Label_file
         '
