@@ -107,6 +107,7 @@ Public Class Form_Screenshot
                                 End If
                             Next
                         Next
+                        oBitmap1.Dispose()
 
 
                         Form1.plfall_iFrameNumber = (Form1.plfall_iFrameNumberMAX + 1) / 2 - 1
@@ -134,6 +135,7 @@ Public Class Form_Screenshot
                                 End If
                             Next
                         Next
+                        oBitmap2.Dispose()
                     End If
                     If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfmod Then
                         Dim iTmp_Backup As Integer = Form1.plfall_iFrameNumberMAX
@@ -164,6 +166,7 @@ Public Class Form_Screenshot
                                     End If
                                 Next
                             Next
+                            oBitmap1.Dispose()
                         Next
                         Form1.plfall_iFrameNumberMAX = iTmp_Backup
                     End If
@@ -192,6 +195,7 @@ Public Class Form_Screenshot
                                 End If
                             Next
                         Next
+                        oBitmap1.Dispose()
                     End If
                     If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfsim And Form1.plfsim_isSelfWeight = True Then
                         Form1.VP.Invalidate()
@@ -217,6 +221,7 @@ Public Class Form_Screenshot
                                 End If
                             Next
                         Next
+                        oBitmap1.Dispose()
                         Form1.plfsim_ShowSelfWeightFrame(False, False)
                         Form1.plfsim_iSelfWeightFrameNumber = Form1.plfsim_iSelfWeightFrameNumber + 1
                         Form1.VP.Invalidate()
@@ -401,13 +406,13 @@ Public Class Form_Screenshot
         If dFactor = 0.5 Then iMargin = 32
         If dFactor = 2 Then iMargin = 16
         'Horizontal Margin berechnen
-        If iWidth \ iMargin <> 0 Then
+        If iWidth Mod iMargin <> 0 Then
             Dim iWidthTmp As Integer = iWidth
             iWidth = (1 + iWidth \ iMargin) * iMargin
             iMarginHorizontal = (iWidth - iWidthTmp) \ 2
         End If
         'Vertical Margin berechnen
-        If iHeight \ iMargin <> 0 Then
+        If iHeight Mod iMargin <> 0 Then
             Dim iHeightTmp = iHeight
             iHeight = (1 + iHeight \ iMargin) * iMargin
             iMarginVertical = (iHeight - iHeightTmp) \ 2
@@ -425,7 +430,16 @@ Public Class Form_Screenshot
     End Function
 
     Private Sub CB_PPT_Click(sender As Object, e As EventArgs) Handles CB_PPT.Click
-        Screenshot(False, False, CaptureScreen)
+        ScreenshotAndDispose(False, False)
+    End Sub
+
+    Private Sub ScreenshotAndDispose(ByVal bNextPage As Boolean, ByVal bNextResult As Boolean)
+        Dim oBmp As Bitmap = CaptureScreen()
+        Try
+            Screenshot(bNextPage, bNextResult, oBmp)
+        Finally
+            oBmp.Dispose()
+        End Try
     End Sub
 
     Public Sub Screenshot(ByVal bNextPage As Boolean, ByVal bNextResult As Boolean, ByRef bmp As Bitmap)
@@ -444,7 +458,11 @@ Public Class Form_Screenshot
         Try
             objSlide = objPresentation.Slides(oPpt.ActiveWindow.Selection.SlideRange.SlideNumber)
         Catch ex As Exception
-            objSlide = oPpt.SlideShowWindows(1).View.Slide
+            Try
+                objSlide = oPpt.SlideShowWindows(1).View.Slide
+            Catch ex2 As Exception
+                Exit Sub
+            End Try
         End Try
         objSlide.Shapes.PasteSpecial(DataType:=Microsoft.Office.Interop.PowerPoint.PpPasteDataType.ppPasteBitmap,
                                      Link:=Microsoft.Office.Core.MsoTriState.msoFalse)
@@ -600,7 +618,7 @@ Public Class Form_Screenshot
 
     Private Function DirectoryAccessible() As Boolean
         DirectoryAccessible = True
-        Dim strFile As String = Replace(Path.GetDirectoryName(Form1.plfall_sModelFile) + "\p1l2a3n4l5a6u7f8V9I0E1W2_WritePermissionTest.txt", "\\", "\")
+        Dim strFile As String = Path.Combine(Path.GetDirectoryName(Form1.plfall_sModelFile), "p1l2a3n4l5a6u7f8V9I0E1W2_WritePermissionTest.txt")
         Try
             System.IO.File.WriteAllText(strFile, "Write permission test")
         Catch ex As Exception
@@ -791,6 +809,7 @@ Public Class Form_Screenshot
                 If ii >= 100 And ii < 1000 Then strFrameMax = "0" & ii
                 strResultFile = strModelPath + "pvanim" + strFrameMax + ".bmp"
                 oBitmap.Save(strResultFile, System.Drawing.Imaging.ImageFormat.Bmp)
+                oBitmap.Dispose()
             Next
             If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfsim And Form1.plfsim_isSelfWeight = False Then strResult = Trim(Form1.pla_arrResults(Form1.plfsim_iresult).Name)
             If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfsim And Form1.plfsim_isSelfWeight = True Then
@@ -881,10 +900,10 @@ Public Class Form_Screenshot
             strAviFile = strModelPath + strModelFile + "_" + strResult + ".avi"
             'Pfad ffmpeg.exe
             strShellCommand = strPathFFMPEG + "ffmpeg.exe -r " + strAviFormat + " -i """ + strModelPath + "pvanim%04d.bmp"" -b:v " + strBitrate + " """ + strAviFile + """"
-            Shell(strShellCommand, AppWinStyle.Hide, True, 20000)
+            Shell(strShellCommand, AppWinStyle.Hide, True, -1)
             If My.Settings.plfall_Videoformat = 1 Then
                 strShellCommand = strPathFFMPEG + "ffmpeg.exe -i """ + strAviFile + """ -c:v libx264 -crf 19 -preset slow """ + strModelPath + strModelFile + "_" + strResult + ".mp4"""
-                Shell(strShellCommand, AppWinStyle.Hide, True, 20000)
+                Shell(strShellCommand, AppWinStyle.Hide, True, -1)
                 'Quellenfile jetzt löschen
                 If System.IO.File.Exists(strAviFile) Then System.IO.File.Delete(strAviFile)
             End If
@@ -949,7 +968,7 @@ Public Class Form_Screenshot
                 Form1.VP.Invalidate()
                 Form1.Refresh()
                 Me.Refresh()
-                Screenshot(True, False, CaptureScreen)
+                ScreenshotAndDispose(True, False)
             Next
             Dim bFEColors As Boolean = Form1.plfsim_FEColors
             Dim sngAmplification As Single = Form1.plfsim_sngAmplification
@@ -961,7 +980,7 @@ Public Class Form_Screenshot
             Form1.VP.Invalidate()
             Form1.Refresh()
             Me.Refresh()
-            Screenshot(True, False, CaptureScreen)
+            ScreenshotAndDispose(True, False)
             Form1.plfsim_FEColors = False
             Form1.plfsim_sngAmplification = 0
             Form1.plfsim_FEMesh = True
@@ -969,7 +988,7 @@ Public Class Form_Screenshot
             Form1.VP.Invalidate()
             Form1.Refresh()
             Me.Refresh()
-            Screenshot(True, False, CaptureScreen)
+            ScreenshotAndDispose(True, False)
             Form1.plfsim_FEColors = bFEColors
             Form1.plfsim_sngAmplification = sngAmplification
             Form1.plfsim_FEMesh = bFEMesh
@@ -988,7 +1007,7 @@ Public Class Form_Screenshot
                 Form1.VP.Invalidate()
                 Form1.Refresh()
                 Me.Refresh()
-                Screenshot(True, False, CaptureScreen)
+                ScreenshotAndDispose(True, False)
             Next
         End If
         If Form1.plfall_iDisplayMode = Form1.eDisplaymode.plfmod Then
@@ -998,7 +1017,7 @@ Public Class Form_Screenshot
                 Form1.VP.Invalidate()
                 Form1.Refresh()
                 Me.Refresh()
-                Screenshot(True, False, CaptureScreen)
+                ScreenshotAndDispose(True, False)
             Next
         End If
     End Sub
