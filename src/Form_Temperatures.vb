@@ -126,6 +126,8 @@ Public Class Form_Temperatures
 
         If Me.Visible = False Then Exit Sub
 
+        Dim dOldTimeDivisor As Double = plftemp_dTimeDivisor
+        Dim sOldTimeUnit As String = plftemp_sTimeUnit
         plftemp_dTimeDivisor = 1.0#
 
         '1) Sensornummer (1-8) in Stringwert für Anzeige überführen
@@ -233,6 +235,8 @@ Public Class Form_Temperatures
         If iNumberDifferentSampling <= 10 Then
             plftemp_zeitmin = dTimeStart_Old
             plftemp_zeitmax = dTimeEnd_Old
+            plftemp_dTimeDivisor = dOldTimeDivisor
+            plftemp_sTimeUnit = sOldTimeUnit
             Exit Sub
         End If
 
@@ -743,6 +747,7 @@ Public Class Form_Temperatures
             ' The chart is docked to fill the form at (0,0), so form client coordinates and chart
             ' coordinates are the same here.
             e.Graphics.DrawRectangle(RectDraw, ex1, ey1, Math.Abs(ex2 - ex1), Math.Abs(ey2 - ey1))
+            RectDraw.Dispose()
         End If
     End Sub
 
