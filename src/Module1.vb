@@ -503,7 +503,7 @@ Module Module1
                     ' \ 3 turns floats into a vertex index.
                     TriangleStart = Form1.iplfsim_VBOVerticesCount_WithoutBeams \ 3
                     TriangleEnde = Form1.plfsim_VBOverticesRESULT.Length \ 3
-                    gl.DrawArrays(gl.GL_TRIANGLES, TriangleStart, (TriangleEnde - TriangleStart) + 3)
+                    gl.DrawArrays(gl.GL_TRIANGLES, TriangleStart, TriangleEnde - TriangleStart)
                 End If
             End If
 
