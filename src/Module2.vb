@@ -1010,7 +1010,7 @@ Module Module2
 
         Protected Overloads Overrides Sub Draw(ByVal ddata As DrawParams)
 
-            Render(Nothing)
+            Render(ddata)
 
         End Sub
 
