@@ -382,7 +382,7 @@ Module Module3
         End Sub
 
         Protected Overrides Sub Draw(ByVal ddata As DrawParams)
-            Render(Nothing)
+            Render(ddata)
         End Sub
         ''' <summary>
         ''' Shadows need only positions, so normals and texture coordinates are not enabled here.
