@@ -135,7 +135,7 @@ End Sub
         End If
         ' If the range is empty or inverted, both limits go back to their load-time values
         ' together, so a half-valid pair is never applied.
-        If f_max <= f_min Then
+        If CDbl(Format(f_max, "0")) <= CDbl(Format(f_min, "0")) Then
             f_min = f_min_old
             f_max = f_max_old
         End If
@@ -183,7 +183,7 @@ End Sub
         Else
             flex_max = flex_max_old
         End If
-        If flex_max <= flex_min Then
+        If CDbl(Format(flex_max, "0E+00")) <= CDbl(Format(flex_min, "0E+00")) Then
             flex_min = flex_min_old
             flex_max = flex_max_old
         End If
