@@ -315,6 +315,12 @@ Partial Public Class Form1
                 If SelectedGroup = -1 Then  'or error cancel
                     plfsim_ActionMode = eActionMode.None
                     MENU_plfsim_AddLines.Checked = False
+                    plfsim_sngAmplification = plfsim_sngAmplification_Backup
+                    plfsim_sngAmplification_old = plfsim_sngAmplification_Backup
+                    plfall_iProjection = plfsim_iProjection_Backup
+                    plfall_Set_Perspective()
+                    plfsim_Mesh_Show_Result(plfsim_iresult, 1, False, False)
+                    VP.Invalidate()
                     If Form_Groups.Visible Then Form_Groups.DG_Groups.Enabled = True
                     Cursor = Cursors.Default
                     Exit Sub
