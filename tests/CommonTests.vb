@@ -17,7 +17,7 @@ Public Class CommonTests
         Return App.Open(CommonFiles.WritePlfsim(App.TempDir()))
     End Function
 
-    ''' <summary>C2/C3: side menu Open and Save As through their dialogs; the saved file opens again alike.</summary>
+    ''' <summary>Side menu Open and Save As through their dialogs; the saved file opens again alike.</summary>
     <Fact>
     Public Sub OpenAndSaveAsThroughSideMenu()
         Dim sDir As String = App.TempDir()
@@ -37,7 +37,7 @@ Public Class CommonTests
         Assert.Equal(140.0, f.plfall_ResultLinks(2).Frequency)
     End Sub
 
-    ''' <summary>C2: a refused file (first line not VERTEX) leaves the no-file state of the start, so the side menu's Open works on.</summary>
+    ''' <summary>A refused file (first line not VERTEX) leaves the no-file state of the start, so the side menu's Open works on.</summary>
     <Fact>
     Public Sub RefusedFileLeavesNoFileState()
         Dim sDir As String = App.TempDir()
@@ -52,7 +52,7 @@ Public Class CommonTests
         Assert.Equal(Form1.eDisplaymode.plfsim, f.plfall_iDisplayMode)
     End Sub
 
-    ''' <summary>C4: opening the dialog changes nothing; a control takes effect at once; OK and closing the window persist.</summary>
+    ''' <summary>Opening the dialog changes nothing; a control takes effect at once; OK and closing the window persist.</summary>
     <Fact>
     Public Sub SettingsApplyAtOnceAndPersist()
         Dim f As Form1 = OpenPlate()
@@ -82,7 +82,7 @@ Public Class CommonTests
         End With
     End Sub
 
-    ''' <summary>C4: the plfmod colour scale list maps its entries as its handler reads them back, in English too.</summary>
+    ''' <summary>The plfmod colour scale list maps its entries as its handler reads them back, in English too.</summary>
     <Fact>
     Public Sub PlfmodColourScaleListMatchesHandler()
         Dim f As Form1 = App.Start()
@@ -99,7 +99,7 @@ Public Class CommonTests
         fs.Close()
     End Sub
 
-    ''' <summary>C5: F9 switches menus, the settings dialog and chart captions to German and back.</summary>
+    ''' <summary>F9 switches menus, the settings dialog and chart captions to German and back.</summary>
     <Fact>
     Public Sub F9SwitchesLanguage()
         Dim f As Form1 = OpenPlate()
@@ -113,7 +113,7 @@ Public Class CommonTests
         Assert.Equal("Results", f.TSM_plfsim_ShowResults.Text)
     End Sub
 
-    ''' <summary>C6: a .plfview written from the plfsim menu and read back restores camera and amplification.</summary>
+    ''' <summary>A .plfview written from the plfsim menu and read back restores camera and amplification.</summary>
     <Fact>
     Public Sub SaveAndRestoreView()
         Dim f As Form1 = OpenPlate()
@@ -130,7 +130,7 @@ Public Class CommonTests
         Assert.Equal(7.0F, f.plfsim_sngAmplification)
     End Sub
 
-    ''' <summary>C7: standard-view dialog sets up axis and standard view; toolbar button 0 and middle double-click restore it.</summary>
+    ''' <summary>Standard-view dialog sets up axis and standard view; toolbar button 0 and middle double-click restore it.</summary>
     <Fact>
     Public Sub StandardViewDialog()
         Dim f As Form1 = OpenPlate()
@@ -150,7 +150,7 @@ Public Class CommonTests
         d.Close()
     End Sub
 
-    ''' <summary>C8: play/pause, Timer1 frames, Space, next result, more frames and more deformation.</summary>
+    ''' <summary>Play/pause, Timer1 frames, Space, next result, more frames and more deformation.</summary>
     <Fact>
     Public Sub AnimationControls()
         Dim f As Form1 = OpenPlate()
@@ -172,7 +172,7 @@ Public Class CommonTests
         Assert.False(f.plfall_AnimationRunning)
     End Sub
 
-    ''' <summary>C9: presentation mode fills the screen with its end button; the button ends it.</summary>
+    ''' <summary>Presentation mode fills the screen with its end button; the button ends it.</summary>
     <Fact>
     Public Sub PresentationMode()
         Dim f As Form1 = OpenPlate()
@@ -186,7 +186,7 @@ Public Class CommonTests
         Assert.Equal(FormBorderStyle.Sizable, f.FormBorderStyle)
     End Sub
 
-    ''' <summary>C10: F10 theme, PgUp focal length, F12 swing, Esc leaves the measuring mode.</summary>
+    ''' <summary>F10 theme, PgUp focal length, F12 swing, Esc leaves the measuring mode.</summary>
     <Fact>
     Public Sub Keys_()
         Dim f As Form1 = OpenPlate()
@@ -211,7 +211,7 @@ Public Class CommonTests
         Assert.True(f.MenuStrip2.Enabled)
     End Sub
 
-    ''' <summary>C11/C12: info window, licence text, OpenGL details to the clipboard, GPU hint.</summary>
+    ''' <summary>Info window, licence text, OpenGL details to the clipboard, GPU hint.</summary>
     <Fact>
     Public Sub InfoDialogs()
         Dim f As Form1 = OpenPlate()
@@ -233,7 +233,7 @@ Public Class CommonTests
         fd.Close()
     End Sub
 
-    ''' <summary>C13: the screenshot area switches to white with its frame; the window copies a bitmap of the chosen size.</summary>
+    ''' <summary>The screenshot area switches to white with its frame; the window copies a bitmap of the chosen size.</summary>
     <Fact>
     Public Sub ScreenshotAreaAndBitmap()
         Dim f As Form1 = OpenPlate()
@@ -259,7 +259,7 @@ Public Class CommonTests
         Assert.Equal(iTheme, f.plfall_ColorTheme)
     End Sub
 
-    ''' <summary>C14: FRF chart curves and markers; a click on a marker selects its result; limits dialog rounds and applies.</summary>
+    ''' <summary>FRF chart curves and markers; a click on a marker selects its result; limits dialog rounds and applies.</summary>
     <Fact>
     Public Sub FrfChart()
         Dim f As Form1 = OpenPlate()
@@ -287,7 +287,7 @@ Public Class CommonTests
         l.Close()
     End Sub
 
-    ''' <summary>C15: FRF import of tab-separated comma-decimal text fills the chart; linking with auto detect puts a marker on the peak.</summary>
+    ''' <summary>FRF import of tab-separated comma-decimal text fills the chart; linking with auto detect puts a marker on the peak.</summary>
     <Fact>
     Public Sub FrfImportAndLinking()
         Dim ci As CultureInfo = Thread.CurrentThread.CurrentCulture

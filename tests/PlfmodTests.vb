@@ -3,7 +3,7 @@ Imports devDept.Geometry
 Imports synoBex
 Imports P = synoBex.Tests.PlfmodFiles
 
-''' <summary>The plfmod jobs (M1-M4) and the Groups/Results windows in plfmod mode.</summary>
+''' <summary>The plfmod jobs and the Groups/Results windows in plfmod mode.</summary>
 <Collection("UI")>
 Public Class PlfmodTests
 

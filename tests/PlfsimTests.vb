@@ -1,7 +1,7 @@
 Imports synoBex
 Imports PF = synoBex.Tests.PlfsimFiles
 
-''' <summary>The pla/plfsim jobs (P1, P2, S1–S11, C16) on PlfsimFiles' structure; edges as "low-high" vertex pairs.</summary>
+''' <summary>The pla/plfsim jobs on PlfsimFiles' structure; edges as "low-high" vertex pairs.</summary>
 <Collection("UI")>
 Public Class PlfsimTests
 
@@ -43,7 +43,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub P1_PlaShowsGroupsResultsBeamsAndEdges_AndSaveConvertsIt()
+    Public Sub PlaShowsGroupsResultsBeamsAndEdges_AndSaveConvertsIt()
         Dim s As String = PF.WritePla(App.TempDir())
         Dim f As Form1 = App.Start()
         PF.German(Sub() f.plfall_Oeffnen(s, False))
@@ -66,7 +66,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub P2_PlaOnTheCommandLineIsConvertedToPlfsim()
+    Public Sub PlaOnTheCommandLineIsConvertedToPlfsim()
         Dim s As String = PF.WritePla(App.TempDir())
         Dim f As Form1 = Nothing
         PF.German(Sub() f = App.Open(s))
@@ -86,7 +86,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S1_PlfsimOpensWithWindowsAndStatusText()
+    Public Sub PlfsimOpensWithWindowsAndStatusText()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         Assert.Equal(" 50 Hz", Forms.Form_Results.DG_Results.Rows(1).Cells(0).Value)
         Assert.Equal("Balken", Forms.Form_Groups.DG_Groups.Rows(2).Cells(1).Value)
@@ -103,7 +103,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S2_ColourTogglesAndEdgesOfHiddenParts()
+    Public Sub ColourTogglesAndEdgesOfHiddenParts()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.TSM_plfsim_FiniteElementColorsStress.PerformClick()
         Assert.True(f.plfsim_bShowStress And f.plfsim_FEColors)
@@ -127,7 +127,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub C16_ResultRowShowsTheResult_AndUntickingHidesThePart()
+    Public Sub ResultRowShowsTheResult_AndUntickingHidesThePart()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         Dim r = Forms.Form_Results
         r.GetType().GetMethod("DG_Results_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r, {r.DG_Results, New DataGridViewCellEventArgs(0, 2)})
@@ -136,9 +136,9 @@ Public Class PlfsimTests
         Assert.Equal({True, False, True}, f.pla_arrGroups.Select(Function(x) x.bShow))
     End Sub
 
-    ''' <summary>C16 in pla mode: unticking a part hides its mesh or its bars, also when the next result is shown.</summary>
+    ''' <summary>In pla mode, unticking a part hides its mesh or its bars, also when the next result is shown.</summary>
     <Fact>
-    Public Sub C16_UntickingHidesAPlaPart()
+    Public Sub UntickingHidesAPlaPart()
         Dim s As String = PF.WritePla(App.TempDir())
         Dim f As Form1 = App.Start()
         PF.German(Sub() f.plfall_Oeffnen(s, False))
@@ -150,7 +150,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S3_ReorderAndInvertAreSavedAndReopened()
+    Public Sub ReorderAndInvertAreSavedAndReopened()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_ChangeResultOrder.PerformClick()
         Dim m = Forms.Form_plfsim_MoveResults
@@ -171,7 +171,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S4_SelfWeightCasesAreSavedAndPlayed()
+    Public Sub SelfWeightCasesAreSavedAndPlayed()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_SelfWeight.PerformClick()
         Dim w = Forms.Form_plfsim_SelfWeight
@@ -200,7 +200,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S5_AddedLineIsSaved()
+    Public Sub AddedLineIsSaved()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_AddLines.PerformClick()
         ' Pick points follow Platte's vertices in triangle order 0, 1, 4, 3, 2, 5.
@@ -214,7 +214,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S6_DeletedLineIsSaved()
+    Public Sub DeletedLineIsSaved()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_DeleteLines.PerformClick()
         ' Line k of Platte is entity StartEntity + k; line 1 is 1-2. A pick on a flagged line unflags it.
@@ -227,7 +227,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S7_DeletedElementIsSaved_S8_SwitchedNormalIsSaved()
+    Public Sub DeletedElementIsSaved_SwitchedNormalIsSaved()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_DeleteElements.PerformClick()
         Flag(f, f.plfsim_iDeleteElements_StartEntity + 2)
@@ -240,7 +240,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S9_MovedVertexIsSaved_AndASecondSessionOffersOnlyItsGroup()
+    Public Sub MovedVertexIsSaved_AndASecondSessionOffersOnlyItsGroup()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         Dim mv = Forms.Form_plfsim_MoveVertices
         f.MENU_plfsim_MoveVertices.PerformClick()
@@ -256,7 +256,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S10_MeasureDistanceOfTwoVertices()
+    Public Sub MeasureDistanceOfTwoVertices()
         Dim f As Form1 = App.Open(PF.WritePlfsim(App.TempDir()))
         f.MENU_plfsim_MeasureDistance.PerformClick()
         ' The mouse is moved onto vertices 0 and 5 (top view) and clicked.
@@ -274,7 +274,7 @@ Public Class PlfsimTests
     End Sub
 
     <Fact>
-    Public Sub S11_ImportResults_ImportGeometry_MoveVisibleParts()
+    Public Sub ImportResults_ImportGeometry_MoveVisibleParts()
         Dim d As String = App.TempDir()
         Dim f As Form1 = App.Open(PF.WritePlfsim(d))
         ' Import into a model with stress values from a file without them, then save and reopen.

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports synoBex
 
 ''' <summary>
-''' The temperature jobs (H1, H2) on the file PlftmpFile writes: two used sensors (channel 1 rises
+''' The temperature jobs on the file PlftmpFile writes: two used sensors (channel 1 rises
 ''' 20 to 40 °C, channel 2 falls 60 to 30 °C over 0 to 300 s in 15 s steps) and a third unused one.
 ''' </summary>
 <Collection("UI")>
