@@ -64,42 +64,42 @@ Partial Public Class Form1
             Case eTransparency._080p : TSM_plftemp_Transparency_80Checked = True
             Case eTransparency._100p : TSM_plftemp_Transparency_100Checked = True
         End Select
-        If TSM_plftemp_Transparency_0Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_0Checked = True Then
             TSM_plftemp_Transparency_0.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_0.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_Transparency_20Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_20Checked = True Then
             TSM_plftemp_Transparency_20.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_20.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_Transparency_40Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_40Checked = True Then
             TSM_plftemp_Transparency_40.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_40.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_Transparency_60Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_60Checked = True Then
             TSM_plftemp_Transparency_60.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_60.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_Transparency_80Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_80Checked = True Then
             TSM_plftemp_Transparency_80.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_80.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_Transparency_100Checked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_Transparency_100Checked = True Then
             TSM_plftemp_Transparency_100.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_Transparency_100.Image = My.Resources.Icon32x32_Empty
         End If
-        If TSM_plftemp_ShowEdgesChecked = True Then     'Revision 00022 new Code
+        If TSM_plftemp_ShowEdgesChecked = True Then
             TSM_plftemp_ShowEdges.Image = My.Resources.Icon32x32_Checkmark
         Else
             TSM_plftemp_ShowEdges.Image = My.Resources.Icon32x32_Empty
         End If
-        If TCM_plftmp_TemperaturSignalsChecked = True Then     'Revision 00022 new Code
+        If TCM_plftmp_TemperaturSignalsChecked = True Then
             TCM_plftmp_TemperaturSignals.Image = My.Resources.Icon32x32_Checkmark
         Else
             TCM_plftmp_TemperaturSignals.Image = My.Resources.Icon32x32_Empty
@@ -159,8 +159,8 @@ Partial Public Class Form1
                 ' Contains matches ".plftmp" anywhere in the name. Cross temperatures are set
                 ' before the sensors are added.
                 If plfall_FileName.Contains(".plftmp") Then
-                    plftemp_SetCrossTemperaturesInVPGeo()     'Revision 00030 new Code
-                    plftemp_AddSensorsToVPGeo(True)     'Revision 00012 new Code
+                    plftemp_SetCrossTemperaturesInVPGeo()
+                    plftemp_AddSensorsToVPGeo(True)
                     VP.Invalidate()
                 End If
             End If
@@ -168,7 +168,7 @@ Partial Public Class Form1
 
         ' The GPU dialog appears only when the renderer reports an Intel or HD Graphics adapter
         ' and WMI lists another adapter whose name contains neither.
-        If plfall_bCheckDiscreteGPU = True Then     'Revision 00024 new Code
+        If plfall_bCheckDiscreteGPU = True Then
             plfall_lGPUs.Clear()
             plfall_DiscreteGraphics = ""
             If UCase(VP.RendererName).Contains("INTEL") OrElse UCase(VP.RendererName).Contains("HD GRAPHICS") Then
@@ -180,7 +180,7 @@ Partial Public Class Form1
 
         ' Only a single argument is treated as a file to open. GetExtension keeps the case, so
         ' this match is case-sensitive, unlike the drag and drop check.
-        If My.Application.CommandLineArgs.Count = 1 Then     'Revision 00016 new Code.
+        If My.Application.CommandLineArgs.Count = 1 Then
             Select Case IO.Path.GetExtension(My.Application.CommandLineArgs(0))
                 Case ".plfsim", ".plfmod", ".plfsrf", ".plftmp", ".pla", ".plftda"
                     CommandMode_bIsCommandMode = True
@@ -189,31 +189,31 @@ Partial Public Class Form1
                     VP.CoordinateSystemIcon.Visible = True
                     VP.ViewCubeIcon.Visible = True
                     VP.Invalidate()
-                    Set_Standard_View(False)     'Revision 00017 new Code
+                    Set_Standard_View(False)
             End Select
         Else
             plfall_ShowDummy()
-            Set_Standard_View(False)     'Revision 00017 new Code
+            Set_Standard_View(False)
         End If
 
         ' The window is maximized only after any file from the command line has been opened.
         WindowState = FormWindowState.Maximized
         Me.BringToFront()
-        If plfall_bFirstOpen = True Then     'Revision 00024 new Code
-            plfall_ShowQuickStart(eDisplaymode.None, True)     'Revision 00028 new Code
+        If plfall_bFirstOpen = True Then
+            plfall_ShowQuickStart(eDisplaymode.None, True)
         End If
 
         ' This can run in addition to the first-open quick start above, so both calls may happen
         ' during one start.
         If CommandMode_bIsCommandMode = True Then
             If CommandMode_FirstOpenDisplayMode <> eDisplaymode.None Then
-                plfall_ShowQuickStart(CommandMode_FirstOpenDisplayMode, True)     'Revision 00028 new Code
+                plfall_ShowQuickStart(CommandMode_FirstOpenDisplayMode, True)
             End If
         End If
 
         ' Warns about anti-aliasing when the largest screen area exceeds the threshold. Setting
         ' the flag keeps this branch from running again while the flag stays True.
-        If My.Settings.plfall_bFirstTimeUHDWithAA = False Then     'Revision 00026 new Code
+        If My.Settings.plfall_bFirstTimeUHDWithAA = False Then
             If plfall_AntiAliasing = True Then
                 Dim iBiggestArea As Long = 0
                 Dim allScreens() As Screen
@@ -506,7 +506,7 @@ Partial Public Class Form1
             Return
         End Try
 
-        Try     'Revision 00029
+        Try
             ' Uses the slide selected in the active window. If reading the selection throws, it
             ' falls back to the slide shown in the first slide show window.
             oSlide = oPres.Slides(CType(pptapp.ActiveWindow.Selection.SlideRange.SlideNumber, Object))
@@ -538,7 +538,7 @@ Partial Public Class Form1
         If FormSettings.Visible Then FormSettings.Close()
         ' Releases toolbar button 5 and stops playback before another file is opened. The empty
         ' path is passed to plfall_Oeffnen as it stands.
-        Me.VP.ToolBar.Buttons(5).Pushed = False 'Revision 00032 new Code
+        Me.VP.ToolBar.Buttons(5).Pushed = False
         ButtonPressed_PlayPause(False)
         plfall_Oeffnen("", False)
         VP.ToolBar.Visible = True
