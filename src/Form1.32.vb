@@ -71,7 +71,7 @@ Partial Public Class Form1
 
     Public Sub plfmod_Normalenmittlung()
 
-        Dim s32_VBO_Begin As Integer = 0
+        Dim iVBO_Begin As Integer = 0
         Dim pt1 As Integer, pt2 As Integer, pt3 As Integer, m1 As Integer, m2 As Integer, iDreieck As Integer
 
         For m1 = 0 To UBound(plfmod_Bauteile)
@@ -83,7 +83,7 @@ Partial Public Class Form1
                     ' The slot order here (parts, then each part's polygon range, then triangles,
                     ' three slots each) must match plfmod_CreateVBO, because the groups built
                     ' below are stored as slot indices into plfmod_VBOData.
-                    plfmod_Polygone(m2).VBOStart = s32_VBO_Begin
+                    plfmod_Polygone(m2).VBOStart = iVBO_Begin
 
                     For iDreieck = 0 To plfmod_Polygone(m2).Vertices.Count \ 3 - 1
 
@@ -93,20 +93,20 @@ Partial Public Class Form1
                         pt3 = plfmod_Knoten_Mapping(plfmod_Polygone(m2).Vertices(iDreieck * 3 + 1))
                         pt1 = plfmod_Knoten_Mapping(plfmod_Polygone(m2).Vertices(iDreieck * 3 + 2))
 
-                        plfmod_VBOData(s32_VBO_Begin + 0).x = plfmod_Knoten(pt2).x
-                        plfmod_VBOData(s32_VBO_Begin + 0).y = plfmod_Knoten(pt2).y
-                        plfmod_VBOData(s32_VBO_Begin + 0).z = plfmod_Knoten(pt2).z
-                        plfmod_VBOData(s32_VBO_Begin + 1).x = plfmod_Knoten(pt3).x
-                        plfmod_VBOData(s32_VBO_Begin + 1).y = plfmod_Knoten(pt3).y
-                        plfmod_VBOData(s32_VBO_Begin + 1).z = plfmod_Knoten(pt3).z
-                        plfmod_VBOData(s32_VBO_Begin + 2).x = plfmod_Knoten(pt1).x
-                        plfmod_VBOData(s32_VBO_Begin + 2).y = plfmod_Knoten(pt1).y
-                        plfmod_VBOData(s32_VBO_Begin + 2).z = plfmod_Knoten(pt1).z
+                        plfmod_VBOData(iVBO_Begin + 0).x = plfmod_Knoten(pt2).x
+                        plfmod_VBOData(iVBO_Begin + 0).y = plfmod_Knoten(pt2).y
+                        plfmod_VBOData(iVBO_Begin + 0).z = plfmod_Knoten(pt2).z
+                        plfmod_VBOData(iVBO_Begin + 1).x = plfmod_Knoten(pt3).x
+                        plfmod_VBOData(iVBO_Begin + 1).y = plfmod_Knoten(pt3).y
+                        plfmod_VBOData(iVBO_Begin + 1).z = plfmod_Knoten(pt3).z
+                        plfmod_VBOData(iVBO_Begin + 2).x = plfmod_Knoten(pt1).x
+                        plfmod_VBOData(iVBO_Begin + 2).y = plfmod_Knoten(pt1).y
+                        plfmod_VBOData(iVBO_Begin + 2).z = plfmod_Knoten(pt1).z
 
                         ' VBOEnd marks the first of the three slots of the latest triangle, so
                         ' readers add 2 to reach its last slot.
-                        plfmod_Polygone(m2).VBOEnd = s32_VBO_Begin
-                        s32_VBO_Begin = s32_VBO_Begin + 3
+                        plfmod_Polygone(m2).VBOEnd = iVBO_Begin
+                        iVBO_Begin = iVBO_Begin + 3
                     Next
 
                 Next
@@ -175,17 +175,17 @@ Partial Public Class Form1
         Next
 
         'Komprimieren
-        s32_VBO_Begin = 0
+        iVBO_Begin = 0
 
         For m1 = 0 To plfmod_Normalenmittelung.Length - 1
             Dim list As List(Of Integer) = plfmod_Normalenmittelung(m1)
             If list.Count > 0 Then
-                s32_VBO_Begin = s32_VBO_Begin + 1
+                iVBO_Begin = iVBO_Begin + 1
             End If
         Next
 
-        Dim Normalenmittelung2(s32_VBO_Begin - 1) As List(Of Integer)
-        s32_VBO_Begin = 0
+        Dim Normalenmittelung2(iVBO_Begin - 1) As List(Of Integer)
+        iVBO_Begin = 0
         For m1 = 0 To plfmod_Normalenmittelung.Length - 1
 
             Dim list As New List(Of Integer)
@@ -198,8 +198,8 @@ Partial Public Class Form1
                 ' empty array.
                 list.Add(m1)
                 list.Sort()
-                Normalenmittelung2(s32_VBO_Begin) = list
-                s32_VBO_Begin = s32_VBO_Begin + 1
+                Normalenmittelung2(iVBO_Begin) = list
+                iVBO_Begin = iVBO_Begin + 1
 
             End If
 
@@ -372,7 +372,7 @@ Partial Public Class Form1
         Dim fNormalenrichtung_x As Single
         Dim fNormalenrichtung_y As Single
         Dim fNormalenrichtung_z As Single
-        Dim s32_VBO_Begin As Single
+        Dim fTextureCoord As Single
 
         For m1 = 0 To UBound(plfmod_Bauteile)
 
@@ -381,7 +381,7 @@ Partial Public Class Form1
             colB = plfmod_Bauteile(m1).colB
             ' The part's position scaled to 0 to 1, used as texture coordinate when per-node
             ' colours are off. Example: with five parts, part 2 gives 2 / 4 = 0.5.
-            s32_VBO_Begin = If(plfmod_Bauteile.Length > 1, m1 / (plfmod_Bauteile.Length - 1), 0)
+            fTextureCoord = If(plfmod_Bauteile.Length > 1, m1 / (plfmod_Bauteile.Length - 1), 0)
 
             If plfall_iDisplayMode = eDisplaymode.plftda Then
                 colR = plftda_Graustufe
@@ -433,9 +433,9 @@ Partial Public Class Form1
                                 plfmod_VBOData(iVerticesID + 1).TextureCoord = plfmod_Knoten_Point3D_TextureCoord(pt3)
                                 plfmod_VBOData(iVerticesID + 2).TextureCoord = plfmod_Knoten_Point3D_TextureCoord(pt1)
                             Else
-                                plfmod_VBOData(iVerticesID + 0).TextureCoord = s32_VBO_Begin
-                                plfmod_VBOData(iVerticesID + 1).TextureCoord = s32_VBO_Begin
-                                plfmod_VBOData(iVerticesID + 2).TextureCoord = s32_VBO_Begin
+                                plfmod_VBOData(iVerticesID + 0).TextureCoord = fTextureCoord
+                                plfmod_VBOData(iVerticesID + 1).TextureCoord = fTextureCoord
+                                plfmod_VBOData(iVerticesID + 2).TextureCoord = fTextureCoord
                             End If
 
                             iVerticesID = iVerticesID + 3
