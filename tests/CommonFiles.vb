@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' Writes a small *.plfsim file in the layout plfsim_OpenFile (src/Form1.20.vb) reads: a square plate
+''' Writes a small *.plfsim file in the layout plfsim_OpenFile (src/Form1.plfsimOpenFile.vb) reads: a square plate
 ''' 100 x 100 of 4 vertices and 2 triangles in one part, its 4 outline edges, two results ("Mode 1",
 ''' "Mode 2") and FRF curves X/Y/Z over 11 frequencies 0..200 Hz with two result links:
 ''' "Mode 1" at 60 Hz in X and "Mode 2" at 140 Hz in Y.

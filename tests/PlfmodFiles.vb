@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Writes small *.plfmod files in the layout of Write_plfmod / plfmod_OpenFile (src/Form1.31.vb).
+''' Writes small *.plfmod files in the layout of Write_plfmod / plfmod_OpenFile (src/Form1.plfmodOpenFile.vb).
 ''' Two parts: "A" is a square plate (nodes 1-4, four lines, two triangles), "B" a beam (nodes 5, 6,
 ''' one line, no triangles). The nodes are stored mixed (1, 5, 2, 6, 3, 4), not sorted by part.
 ''' Two results (10 Hz, 20 Hz) and four frequencies 5/10/15/20 Hz.
@@ -96,7 +96,7 @@ Public Module PlfmodFiles
 
     ''' <summary>
     ''' The same two parts, nodes, lines and triangles as a *.plftda file (layout of plftda_OpenFile,
-    ''' src/Form1.48.vb): measuring points at nodes 2 (part A) and 6 (part B), two time steps, no
+    ''' src/Form1.plftdaOpenFile.vb): measuring points at nodes 2 (part A) and 6 (part B), two time steps, no
     ''' displacement group, all recorded displacements zero.
     ''' </summary>
     Public Function WritePlftda(sFile As String) As String

@@ -58,7 +58,7 @@ Module PlfsimFiles
     Public Const BeamRadius As Double = 5
 
     ''' <summary>
-    ''' The same structure as plfsim_SaveFile (Form1.21.vb) writes it: vertices 0..9 are the .pla's
+    ''' The same structure as plfsim_SaveFile (Form1.plfsimSaveFile.vb) writes it: vertices 0..9 are the .pla's
     ''' 1..10, each beam a six-sided tube of 12 triangles with own corners (vertices 10..81).
     ''' Triangles 0..3 Platte, 4..5 Wand, 6..29 Balken; edges 0..5 Platte, 6..9 Wand.
     ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Writes small *.plfsrf files in the layout plfsrf_OpenFile (src/Form1.16.vb) reads: identifier,
+''' Writes small *.plfsrf files in the layout plfsrf_OpenFile (src/Form1.plfsrfOpenFile.vb) reads: identifier,
 ''' 18 header doubles, edge types, workpiece type, 20 matrices, grid sizes, z range, axes, nominal
 ''' radii, Int16 heights (x-major) and, for animations, the tool and the frames. With a storage
 ''' exponent of 1 a stored height h is read as h + 32768.

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Writes small *.plftda files in the layout plftda_OpenFile (src/Form1.48.vb) reads: two parts
+''' Writes small *.plftda files in the layout plftda_OpenFile (src/Form1.plftdaOpenFile.vb) reads: two parts
 ''' (BED with nodes 1-4 and a two-triangle face, COL with nodes 5-7 and one triangle), eight lines,
 ''' three measuring points (nodes 1, 2, 6; the chart shows node 2), five time steps 1 ms apart and,
 ''' when asked, one displacement group that moves COL in X and Z.

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' Writes a small *.plftmp file in the layout plftemp_OpenFile (src/Form1.56.vb) reads: a binary STL
+''' Writes a small *.plftmp file in the layout plftemp_OpenFile (src/Form1.plftmpOpenFile.vb) reads: a binary STL
 ''' box 100 x 50 x 20, three sensors of which the third is not used, two channels (one per used
 ''' sensor) and 21 time points 15 s apart (0 to 300 s).
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Writes a small .plfsim in the layout plfsim_OpenFile (Form1.20.vb) reads: one part, a square of
+''' Writes a small .plfsim in the layout plfsim_OpenFile (Form1.plfsimOpenFile.vb) reads: one part, a square of
 ''' two triangles with its four edges, and one result per name, each lifting the square's first
 ''' corner. Names ending in "Hz" are vibration modes, which the PowerPoint export titles.
 ''' </summary>
