@@ -230,34 +230,34 @@ Partial Public Class Form1
                     ' Hover picking runs only with no button pressed, so it does not compete with
                     ' rotating, panning or dragging.
                     If Not plfall_AnimationRunning And Not plfsrf_bAnimationControl And Not (e.Button = Windows.Forms.MouseButtons.Middle Or e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right) Then
-                    Dim ix As Integer = e.X
-                    Dim iy As Integer = VP.Height - e.Y 'Die Y-Koordinaten haben im Viewport einen anderen Nullpunkt als das Koordinaten-System der Maus
-                    Dim pt_tmp As Point3D
-                    Dim dist As Double
-                    Dim dmin As Double = 1.0E+20
-                    plfsrf_ipt_minabstand = -1
-                    If plfsrf_Points.Length >= 3 Then
-                        pt_tmp = VP.WorldToScreen(plfsrf_Points(0), plfsrf_Points(1), plfsrf_Points(2))
-                        For i = 0 To plfsrf_Points.Length - 3 Step 3
-                            pt_tmp = VP.WorldToScreen(plfsrf_Points(i + 0), plfsrf_Points(i + 1), plfsrf_Points(i + 2))
-                            ' Only vertices inside an 8 px square around the cursor are
-                            ' considered. Among those, the Euclidean nearest wins.
-                            If Math.Abs(pt_tmp.X - ix) < 8 Then
-                                If Math.Abs(pt_tmp.Y - iy) < 8 Then
-                                    'in diesem Bereich wird das minimal entfernte Vertex ermittelt
-                                    dist = Math.Sqrt(((pt_tmp.X - ix)) ^ 2 + (pt_tmp.Y - iy) ^ 2)
-                                    If dist < dmin Then
-                                        dmin = dist
-                                        ' This stores the index of the vertex's X component in
-                                        ' plfsrf_Points (a multiple of 3), not the vertex number.
-                                        ' It stays -1 when no vertex is close enough.
-                                        plfsrf_ipt_minabstand = i
+                        Dim ix As Integer = e.X
+                        Dim iy As Integer = VP.Height - e.Y 'Die Y-Koordinaten haben im Viewport einen anderen Nullpunkt als das Koordinaten-System der Maus
+                        Dim pt_tmp As Point3D
+                        Dim dist As Double
+                        Dim dmin As Double = 1.0E+20
+                        plfsrf_ipt_minabstand = -1
+                        If plfsrf_Points.Length >= 3 Then
+                            pt_tmp = VP.WorldToScreen(plfsrf_Points(0), plfsrf_Points(1), plfsrf_Points(2))
+                            For i = 0 To plfsrf_Points.Length - 3 Step 3
+                                pt_tmp = VP.WorldToScreen(plfsrf_Points(i + 0), plfsrf_Points(i + 1), plfsrf_Points(i + 2))
+                                ' Only vertices inside an 8 px square around the cursor are
+                                ' considered. Among those, the Euclidean nearest wins.
+                                If Math.Abs(pt_tmp.X - ix) < 8 Then
+                                    If Math.Abs(pt_tmp.Y - iy) < 8 Then
+                                        'in diesem Bereich wird das minimal entfernte Vertex ermittelt
+                                        dist = Math.Sqrt(((pt_tmp.X - ix)) ^ 2 + (pt_tmp.Y - iy) ^ 2)
+                                        If dist < dmin Then
+                                            dmin = dist
+                                            ' This stores the index of the vertex's X component in
+                                            ' plfsrf_Points (a multiple of 3), not the vertex number.
+                                            ' It stays -1 when no vertex is close enough.
+                                            plfsrf_ipt_minabstand = i
+                                        End If
                                     End If
                                 End If
-                            End If
-                        Next
-                    End If
-                    plfsrf_Zeichnen_Joints()
+                            Next
+                        End If
+                        plfsrf_Zeichnen_Joints()
                     End If
                 End If
             End If

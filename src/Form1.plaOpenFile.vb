@@ -106,42 +106,42 @@ Partial Public Class Form1
         ' The first pass only counts. It finds the TRI and LIN lines, the SOLUTION headers, the
         ' GROUP headers and the highest vertex number, not the number of vertices.
         Try
-        While Not tmpstring Is Nothing
+            While Not tmpstring Is Nothing
 
-            If tmpstring <> "" Then
-                If Strings.Left(tmpstring, 3) = "TRI" Or Strings.Left(tmpstring, 3) = "LIN" Then
-                    platcount = platcount + 1
-                End If
+                If tmpstring <> "" Then
+                    If Strings.Left(tmpstring, 3) = "TRI" Or Strings.Left(tmpstring, 3) = "LIN" Then
+                        platcount = platcount + 1
+                    End If
 
-                ' SOLUTION is compared without UCase, so the header must be upper case to be
-                ' counted here and read in the fourth pass.
-                If tmpstring = "SOLUTION" Then
-                    plasoltn = plasoltn + 1
-                End If
+                    ' SOLUTION is compared without UCase, so the header must be upper case to be
+                    ' counted here and read in the fourth pass.
+                    If tmpstring = "SOLUTION" Then
+                        plasoltn = plasoltn + 1
+                    End If
 
-                ' The header line is skipped at once so that "VERTEX" is never parsed as a number.
-                If UCase(tmpstring) = "VERTEX" Then
-                    binpVERTEX = True : tmpstring = reader.ReadLine()
-                End If
-                If UCase(tmpstring) = "GROUP" Then
-                    binpVERTEX = False
-                    plagcount += 1
-                End If
+                    ' The header line is skipped at once so that "VERTEX" is never parsed as a number.
+                    If UCase(tmpstring) = "VERTEX" Then
+                        binpVERTEX = True : tmpstring = reader.ReadLine()
+                    End If
+                    If UCase(tmpstring) = "GROUP" Then
+                        binpVERTEX = False
+                        plagcount += 1
+                    End If
 
-                If binpVERTEX Then
-                    ' Dots become commas before CInt and CSng, so parsing relies on a culture
-                    ' whose decimal separator is a comma.
-                    strArray = Split(Replace(tmpstring, ".", ","), " ")
-                    ' Vertex numbers index pla_Vertices directly, so gaps are allowed. With
-                    ' numbers 1 to 10 and 50, the array gets 51 entries.
-                    If CInt(strArray(0)) > plavcount Then
-                        plavcount = CInt(strArray(0))
+                    If binpVERTEX Then
+                        ' Dots become commas before CInt and CSng, so parsing relies on a culture
+                        ' whose decimal separator is a comma.
+                        strArray = Split(Replace(tmpstring, ".", ","), " ")
+                        ' Vertex numbers index pla_Vertices directly, so gaps are allowed. With
+                        ' numbers 1 to 10 and 50, the array gets 51 entries.
+                        If CInt(strArray(0)) > plavcount Then
+                            plavcount = CInt(strArray(0))
+                        End If
                     End If
                 End If
-            End If
 
-            tmpstring = reader.ReadLine()
-        End While
+                tmpstring = reader.ReadLine()
+            End While
         Finally
             reader.Close()
         End Try
@@ -180,29 +180,29 @@ Partial Public Class Form1
 
         ' The second pass reads coordinates only and stops at the first GROUP header.
         Try
-        While Not tmpstring Is Nothing
+            While Not tmpstring Is Nothing
 
-            If tmpstring <> "" Then
-                If UCase(tmpstring) = "VERTEX" Then
-                    binpVERTEX = True : tmpstring = reader.ReadLine()
-                End If
-                If UCase(tmpstring) = "GROUP" Then
-                    binpVERTEX = False : Exit While
+                If tmpstring <> "" Then
+                    If UCase(tmpstring) = "VERTEX" Then
+                        binpVERTEX = True : tmpstring = reader.ReadLine()
+                    End If
+                    If UCase(tmpstring) = "GROUP" Then
+                        binpVERTEX = False : Exit While
+                    End If
+
+                    If binpVERTEX Then
+                        strArray = Split(Replace(tmpstring, ".", ","), " ")
+                        Dim ivnr As Integer = CInt(strArray(0))
+                        ' A vertex numbered 0 keeps Nr = 0 and so counts as unused later.
+                        pla_Vertices(ivnr).Nr = ivnr
+                        pla_Vertices(ivnr).X = CSng(strArray(1))
+                        pla_Vertices(ivnr).Y = CSng(strArray(2))
+                        pla_Vertices(ivnr).Z = CSng(strArray(3))
+                    End If
                 End If
 
-                If binpVERTEX Then
-                    strArray = Split(Replace(tmpstring, ".", ","), " ")
-                    Dim ivnr As Integer = CInt(strArray(0))
-                    ' A vertex numbered 0 keeps Nr = 0 and so counts as unused later.
-                    pla_Vertices(ivnr).Nr = ivnr
-                    pla_Vertices(ivnr).X = CSng(strArray(1))
-                    pla_Vertices(ivnr).Y = CSng(strArray(2))
-                    pla_Vertices(ivnr).Z = CSng(strArray(3))
-                End If
-            End If
-
-            tmpstring = reader.ReadLine()
-        End While
+                tmpstring = reader.ReadLine()
+            End While
         Finally
             reader.Close()
         End Try
@@ -235,82 +235,82 @@ Partial Public Class Form1
         pla_arrBalkendurchmesser.Add(0.0F)
 
         Try
-        While Not tmpstring Is Nothing
-            If tmpstring <> "" Then
-                If UCase(tmpstring) = "GROUP" Then
-                    ' A GROUP header closes the previous group, if any. The last group is stored
-                    ' after the loop.
-                    If plaiGroup = plagcount Then Exit While
-                    If plaiGroup > -1 Then
-                        ' Preserve to plaiTriangles keeps one trailing zero slot. The copy loop
-                        ' further down therefore stops at UBound - 1: a group with 5 elements has
-                        ' indices 0 to 5 and copies 0 to 4.
-                        ReDim Preserve plaGroup.V1(plaiTriangles)
-                        ReDim Preserve plaGroup.V2(plaiTriangles)
-                        ReDim Preserve plaGroup.V3(plaiTriangles)
-                        pla_Groups(plaiGroup) = plaGroup
+            While Not tmpstring Is Nothing
+                If tmpstring <> "" Then
+                    If UCase(tmpstring) = "GROUP" Then
+                        ' A GROUP header closes the previous group, if any. The last group is stored
+                        ' after the loop.
+                        If plaiGroup = plagcount Then Exit While
+                        If plaiGroup > -1 Then
+                            ' Preserve to plaiTriangles keeps one trailing zero slot. The copy loop
+                            ' further down therefore stops at UBound - 1: a group with 5 elements has
+                            ' indices 0 to 5 and copies 0 to 4.
+                            ReDim Preserve plaGroup.V1(plaiTriangles)
+                            ReDim Preserve plaGroup.V2(plaiTriangles)
+                            ReDim Preserve plaGroup.V3(plaiTriangles)
+                            pla_Groups(plaiGroup) = plaGroup
+                        End If
+
+                        plaiTriangles = 0
+                        ReDim plaGroup.V1(platcount)
+                        ReDim plaGroup.V2(platcount)
+                        ReDim plaGroup.V3(platcount)
+                        For j = 0 To platcount
+                            plaGroup.V1(j) = 0
+                            plaGroup.V2(j) = 0
+                            plaGroup.V3(j) = 0
+                        Next
+
+                        binpGROUP = True
+                        ' Group header layout: a name line, then an "R G B" line with values 0 to 255
+                        ' for CByte. The line after that is already the first element and is parsed in
+                        ' this same iteration.
+                        tmpstring = reader.ReadLine() : plaGroup.Name_Deutsch = tmpstring
+                        tmpstring = reader.ReadLine() : strArray = Split(tmpstring, " ")
+                        plaGroup.ColorR = CByte(strArray(0))
+                        plaGroup.ColorG = CByte(strArray(1))
+                        plaGroup.ColorB = CByte(strArray(2))
+                        tmpstring = reader.ReadLine()
+                        plaiGroup += 1
                     End If
 
-                    plaiTriangles = 0
-                    ReDim plaGroup.V1(platcount)
-                    ReDim plaGroup.V2(platcount)
-                    ReDim plaGroup.V3(platcount)
-                    For j = 0 To platcount
-                        plaGroup.V1(j) = 0
-                        plaGroup.V2(j) = 0
-                        plaGroup.V3(j) = 0
-                    Next
-
-                    binpGROUP = True
-                    ' Group header layout: a name line, then an "R G B" line with values 0 to 255
-                    ' for CByte. The line after that is already the first element and is parsed in
-                    ' this same iteration.
-                    tmpstring = reader.ReadLine() : plaGroup.Name_Deutsch = tmpstring
-                    tmpstring = reader.ReadLine() : strArray = Split(tmpstring, " ")
-                    plaGroup.ColorR = CByte(strArray(0))
-                    plaGroup.ColorG = CByte(strArray(1))
-                    plaGroup.ColorB = CByte(strArray(2))
-                    tmpstring = reader.ReadLine()
-                    plaiGroup += 1
-                End If
-
-                ' binpGROUP never switches off, so solution lines also pass through here. They are
-                ' ignored because their first field is neither TRI nor LIN.
-                If binpGROUP Then
-                    strArray = Split(tmpstring, " ")
-                    ' Only lines with at least four space-separated fields are treated as
-                    ' elements.
-                    If UBound(strArray) > 2 Then
-                        If strArray(0) = "TRI" Then
-                            plaGroup.V1(plaiTriangles) = CInt(strArray(1))
-                            plaGroup.V2(plaiTriangles) = CInt(strArray(2))
-                            plaGroup.V3(plaiTriangles) = CInt(strArray(3))
-                            plaiTriangles = plaiTriangles + 1
-                        End If
-                        If strArray(0) = "LIN" Then
-                            plaGroup.V1(plaiTriangles) = CInt(strArray(1))
-                            plaGroup.V2(plaiTriangles) = CInt(strArray(2))
-                            If UBound(strArray) > 2 Then
-                                ' A line element stores its third value negated in V3. The sign is
-                                ' what marks it as a line later, so the value must be positive.
-                                ' "LIN 4 7 12" gives V3 = -12. CInt rounds fractional values.
-                                plaGroup.V3(plaiTriangles) = -1 * CInt(Replace(strArray(3), ".", ","))
-                            Else
-                                plaGroup.V3(plaiTriangles) = -10
+                    ' binpGROUP never switches off, so solution lines also pass through here. They are
+                    ' ignored because their first field is neither TRI nor LIN.
+                    If binpGROUP Then
+                        strArray = Split(tmpstring, " ")
+                        ' Only lines with at least four space-separated fields are treated as
+                        ' elements.
+                        If UBound(strArray) > 2 Then
+                            If strArray(0) = "TRI" Then
+                                plaGroup.V1(plaiTriangles) = CInt(strArray(1))
+                                plaGroup.V2(plaiTriangles) = CInt(strArray(2))
+                                plaGroup.V3(plaiTriangles) = CInt(strArray(3))
+                                plaiTriangles = plaiTriangles + 1
                             End If
-                            i = i + 1
-                            plaiTriangles = plaiTriangles + 1
+                            If strArray(0) = "LIN" Then
+                                plaGroup.V1(plaiTriangles) = CInt(strArray(1))
+                                plaGroup.V2(plaiTriangles) = CInt(strArray(2))
+                                If UBound(strArray) > 2 Then
+                                    ' A line element stores its third value negated in V3. The sign is
+                                    ' what marks it as a line later, so the value must be positive.
+                                    ' "LIN 4 7 12" gives V3 = -12. CInt rounds fractional values.
+                                    plaGroup.V3(plaiTriangles) = -1 * CInt(Replace(strArray(3), ".", ","))
+                                Else
+                                    plaGroup.V3(plaiTriangles) = -10
+                                End If
+                                i = i + 1
+                                plaiTriangles = plaiTriangles + 1
+                            End If
                         End If
                     End If
-                End If
 
-            End If
-            tmpstring = reader.ReadLine()
-        End While
-        ReDim Preserve plaGroup.V1(plaiTriangles)
-        ReDim Preserve plaGroup.V2(plaiTriangles)
-        ReDim Preserve plaGroup.V3(plaiTriangles)
-        pla_Groups(plaiGroup) = plaGroup
+                End If
+                tmpstring = reader.ReadLine()
+            End While
+            ReDim Preserve plaGroup.V1(plaiTriangles)
+            ReDim Preserve plaGroup.V2(plaiTriangles)
+            ReDim Preserve plaGroup.V3(plaiTriangles)
+            pla_Groups(plaiGroup) = plaGroup
         Finally
             reader.Close()
         End Try
@@ -329,40 +329,40 @@ Partial Public Class Form1
         plfsim_bhasStressValues = False
 
         Try
-        While Not tmpstring Is Nothing
-            If tmpstring <> "" Then
-                If tmpstring = "SOLUTION" Then
-                    plaiTriangles = plaiTriangles + 1
-                    binpSOLUTION = True
-                    ' A SOLUTION header is followed by a type line and a name line. Both are
-                    ' joined with a tab and split again when the result entries are built.
-                    tmpstring = reader.ReadLine() : pla_sSolutions(plaiTriangles) = tmpstring
-                    tmpstring = reader.ReadLine() : pla_sSolutions(plaiTriangles) = pla_sSolutions(plaiTriangles) & vbTab & tmpstring
-                    ' This is the first data line of the step, and it is handled in the same
-                    ' iteration.
-                    tmpstring = reader.ReadLine()
-                End If
+            While Not tmpstring Is Nothing
+                If tmpstring <> "" Then
+                    If tmpstring = "SOLUTION" Then
+                        plaiTriangles = plaiTriangles + 1
+                        binpSOLUTION = True
+                        ' A SOLUTION header is followed by a type line and a name line. Both are
+                        ' joined with a tab and split again when the result entries are built.
+                        tmpstring = reader.ReadLine() : pla_sSolutions(plaiTriangles) = tmpstring
+                        tmpstring = reader.ReadLine() : pla_sSolutions(plaiTriangles) = pla_sSolutions(plaiTriangles) & vbTab & tmpstring
+                        ' This is the first data line of the step, and it is handled in the same
+                        ' iteration.
+                        tmpstring = reader.ReadLine()
+                    End If
 
-                ' Once the first SOLUTION has been seen, every later non-empty line must be
-                ' "vertex dx dy dz [stress]". The vertex number must not exceed the highest number
-                ' found in the first pass.
-                If binpSOLUTION Then
-                    strArray = Split(Replace(tmpstring, ".", ","), " ")
-                    'Bilden eines temp-Arrays mit einer Iterations-Anzahl
-                    pla_Vertices(CInt(strArray(0))).dX(plaiTriangles) = CSng(strArray(1))
-                    pla_Vertices(CInt(strArray(0))).dY(plaiTriangles) = CSng(strArray(2))
-                    pla_Vertices(CInt(strArray(0))).dZ(plaiTriangles) = CSng(strArray(3))
-                    If strArray.Length >= 5 Then
-                        ' Stress goes through CByte, so it must lie between 0 and 255.
-                        pla_Vertices(CInt(strArray(0))).Stress(plaiTriangles) = CByte(strArray(4))
-                        ' The flag is file-wide. One line with a stress value marks every step as
-                        ' having stress data.
-                        plfsim_bhasStressValues = True
+                    ' Once the first SOLUTION has been seen, every later non-empty line must be
+                    ' "vertex dx dy dz [stress]". The vertex number must not exceed the highest number
+                    ' found in the first pass.
+                    If binpSOLUTION Then
+                        strArray = Split(Replace(tmpstring, ".", ","), " ")
+                        'Bilden eines temp-Arrays mit einer Iterations-Anzahl
+                        pla_Vertices(CInt(strArray(0))).dX(plaiTriangles) = CSng(strArray(1))
+                        pla_Vertices(CInt(strArray(0))).dY(plaiTriangles) = CSng(strArray(2))
+                        pla_Vertices(CInt(strArray(0))).dZ(plaiTriangles) = CSng(strArray(3))
+                        If strArray.Length >= 5 Then
+                            ' Stress goes through CByte, so it must lie between 0 and 255.
+                            pla_Vertices(CInt(strArray(0))).Stress(plaiTriangles) = CByte(strArray(4))
+                            ' The flag is file-wide. One line with a stress value marks every step as
+                            ' having stress data.
+                            plfsim_bhasStressValues = True
+                        End If
                     End If
                 End If
-            End If
-            tmpstring = reader.ReadLine()
-        End While
+                tmpstring = reader.ReadLine()
+            End While
         Finally
             reader.Close()
         End Try

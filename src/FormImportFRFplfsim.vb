@@ -228,61 +228,61 @@ Public Class FormImportFRFplfsim
             ' arrays are not grown here, so this file must have no more valid rows than the
             ' amplitude file.
             Using sr As System.IO.StreamReader = New System.IO.StreamReader(TB_Phase.Text)
-            sline = sr.ReadLine()
-            Do While (Not sline Is Nothing)
-                If Not Trim(sline) = "" Then
-                    sline = Replace(sline, ".", ",")
-                    Dim myString() As [String]
+                sline = sr.ReadLine()
+                Do While (Not sline Is Nothing)
+                    If Not Trim(sline) = "" Then
+                        sline = Replace(sline, ".", ",")
+                        Dim myString() As [String]
 
-                    'Problem: a dirty phrase during writing the text files from MD, the decimal point is sometimes "." instead of ","
-                    'test, if "." are used instead of ","
-                    'Replace "." through ","
-                    'replaced in every case
+                        'Problem: a dirty phrase during writing the text files from MD, the decimal point is sometimes "." instead of ","
+                        'test, if "." are used instead of ","
+                        'Replace "." through ","
+                        'replaced in every case
 
 
-                    myString = Split(sline, vbTab)
+                        myString = Split(sline, vbTab)
 
-                    'pruefung ob gueltigeZeile
-                    If UBound(myString) > 0 Then
-                        'prüfung ob Werte numerisch
-                        If IsNumeric(myString(0)) Then
-                            'Array einlesen
+                        'pruefung ob gueltigeZeile
+                        If UBound(myString) > 0 Then
+                            'prüfung ob Werte numerisch
+                            If IsNumeric(myString(0)) Then
+                                'Array einlesen
 
-                            If UBound(myString) >= 1 Then
-                                If IsNumeric(myString(1)) Then
-                                    Form1.plfall_arrGXXRELPhase(i) = CSng(myString(1))
-                                    ' For example, "GXX" becomes "GXX,Phase".
-                                    Form1.plfall_arrGXXRELPhase_Name = TextBox_GXXREL.Text & ",Phase"
+                                If UBound(myString) >= 1 Then
+                                    If IsNumeric(myString(1)) Then
+                                        Form1.plfall_arrGXXRELPhase(i) = CSng(myString(1))
+                                        ' For example, "GXX" becomes "GXX,Phase".
+                                        Form1.plfall_arrGXXRELPhase_Name = TextBox_GXXREL.Text & ",Phase"
+                                    End If
+
+                                End If
+                                If UBound(myString) >= 2 Then
+                                    If IsNumeric(myString(2)) Then
+                                        Form1.plfall_arrGYYRELPhase(i) = CSng(myString(2))
+                                        Form1.plfall_arrGYYRELPhase_Name = TextBox_GYYREL.Text & ",Phase"
+                                    End If
+                                End If
+                                If UBound(myString) >= 3 Then
+                                    If IsNumeric(myString(3)) Then
+                                        Form1.plfall_arrGZZRELPhase(i) = CSng(myString(3))
+                                        Form1.plfall_arrGZZRELPhase_Name = TextBox_GZZREL.Text & ",Phase"
+                                    End If
                                 End If
 
-                            End If
-                            If UBound(myString) >= 2 Then
-                                If IsNumeric(myString(2)) Then
-                                    Form1.plfall_arrGYYRELPhase(i) = CSng(myString(2))
-                                    Form1.plfall_arrGYYRELPhase_Name = TextBox_GYYREL.Text & ",Phase"
-                                End If
-                            End If
-                            If UBound(myString) >= 3 Then
-                                If IsNumeric(myString(3)) Then
-                                    Form1.plfall_arrGZZRELPhase(i) = CSng(myString(3))
-                                    Form1.plfall_arrGZZRELPhase_Name = TextBox_GZZREL.Text & ",Phase"
-                                End If
-                            End If
 
+                                i = i + 1
 
-                            i = i + 1
-
+                            End If
                         End If
+
                     End If
 
-                End If
 
+                    'lese naechste Zeile
+                    sline = sr.ReadLine()
+                Loop
 
-                'lese naechste Zeile
-                sline = sr.ReadLine()
-            Loop
-
-            'Schliessen des StreamReader-Objekts
+                'Schliessen des StreamReader-Objekts
             End Using
         End If
 
