@@ -63,13 +63,9 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             Else
-                ' With no dialog, the target is derived from the current path. A ".pla" extension,
-                ' in any case, is swapped for ".plfsim"; other paths keep the plain replace.
-                If UCase(Strings.Right(plfall_sModelFile, 4)) = ".PLA" Then
-                    plfall_sModelFile = Strings.Left(plfall_sModelFile, Len(plfall_sModelFile) - 4) & ".plfsim" 'Ersetze pla durch plfsim
-                Else
-                    plfall_sModelFile = Replace(plfall_sModelFile, ".pla", ".plfsim") 'Ersetze pla durch plfsim
-                End If
+                ' With no dialog, the target is the current path with its extension swapped for
+                ' ".plfsim"; a ".pla" in a folder name stays.
+                plfall_sModelFile = IO.Path.ChangeExtension(plfall_sModelFile, ".plfsim") 'Ersetze pla durch plfsim
             End If
 
             Me.Cursor = Cursors.WaitCursor

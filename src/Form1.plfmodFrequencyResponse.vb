@@ -561,7 +561,7 @@ Partial Public Class Form1
     'Schaltet die Animationssteuerung der Prozessvisualisierung an bzw. aktualisiert die Anzeige von Zeit und Frame.
     Public Sub plfsrf_AnimationControl()
         'Der Wert wird beim Zurückkehren aus der Animation wieder hergestellt
-        If Not plfsrf_bAnimationControl Then plfsrf_Drehen_Winkeldarstellung_alterWert = plfsrf_Drehen_Winkeldarstellung
+        plfsrf_Drehen_Winkeldarstellung_alterWert = plfsrf_Drehen_Winkeldarstellung
         If plfsrf_Verfahren = eplfsrfVerfahren.Planfraesen Or plfsrf_Verfahren = eplfsrfVerfahren.Aussendrehen Or
             plfsrf_Verfahren = eplfsrfVerfahren.Innendrehen Or plfsrf_Verfahren = eplfsrfVerfahren.Plandrehen Then
 
