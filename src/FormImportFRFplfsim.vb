@@ -225,8 +225,7 @@ Public Class FormImportFRFplfsim
 
             i = 0
             ' Phase rows are matched to amplitude rows by order (counter i), not by frequency. The
-            ' arrays are not grown here, so this file must have no more valid rows than the
-            ' amplitude file.
+            ' arrays are not grown here, so rows past the amplitude file's rows are skipped.
             Using sr As System.IO.StreamReader = New System.IO.StreamReader(TB_Phase.Text)
                 sline = sr.ReadLine()
                 Do While (Not sline Is Nothing)
@@ -245,7 +244,7 @@ Public Class FormImportFRFplfsim
                         'pruefung ob gueltigeZeile
                         If UBound(myString) > 0 Then
                             'prüfung ob Werte numerisch
-                            If IsNumeric(myString(0)) Then
+                            If IsNumeric(myString(0)) AndAlso i <= UBound(Form1.plfall_arrGXXRELPhase) Then
                                 'Array einlesen
 
                                 If UBound(myString) >= 1 Then

@@ -300,12 +300,15 @@ Public Class CommonTests
             Dim d As FormImportFRFplfsim = Global.synoBex.My.MyProject.Forms.FormImportFRFplfsim
             d.Show(f)
             d.TB_GXYZ.Text = Path.Combine(sDir, "a.txt")
-            d.TB_Phase.Text = ""
+            ' The phase file has one row more than the amplitude file; that row is left out.
+            File.WriteAllText(Path.Combine(sDir, "p.txt"), "0" & vbTab & "10" & vbLf & "50" & vbTab & "20" & vbLf & "100" & vbTab & "30" & vbLf & "150" & vbTab & "40" & vbLf)
+            d.TB_Phase.Text = Path.Combine(sDir, "p.txt")
             d.TextBox_GXXREL.Text = "GXX,REL"
             d.ComboBox_Postfix.SelectedItem = "WZG"
             d.CB_ImportFRF.PerformClick()
             Assert.Equal("GXX,WZG", f.plfall_arrGXXREL_Name)
             Assert.Equal(1.5, f.plfall_arrGXXREL(1), 5)
+            Assert.Equal({10.0, 20.0, 30.0}, f.plfall_arrGXXRELPhase)
             Dim c As FormFRF = Global.synoBex.My.MyProject.Forms.FormFRF
             Assert.Equal(3, c.ChartFRF.Series(0).Points.Count)
             Assert.Equal(10.0, f.plfall_FRF_YAxis_max)
