@@ -561,7 +561,7 @@ Public Class FormVibration
         ' Amplitude 3.2 gives dplase 6.4, step 2, CInt(1.6) + 1 = 3 steps, and a range of -6 to 6.
         Dim dplase As Double = 2.0 * Form1.plftda_dSchwingungsamplitude
         dubschritt = -1.0
-        If dplase >= 0.0005 And dplase < 0.001 Then
+        If dplase < 0.001 Then
             dubschritt = 0.0001
         End If
         If dplase >= 0.001 And dplase < 0.002 Then

@@ -53,8 +53,8 @@ Public Module PlftdaFiles
         Return CSng(-20 * t)
     End Function
 
-    ''' <summary>Writes the test file to sPath; bGroups adds the displacement group.</summary>
-    Public Sub Write(sPath As String, bGroups As Boolean)
+    ''' <summary>Writes the test file to sPath; bGroups adds the displacement group, bStillPlotPoint keeps the plot point still.</summary>
+    Public Sub Write(sPath As String, bGroups As Boolean, Optional bStillPlotPoint As Boolean = False)
         Using bw As New BinaryWriter(File.Open(sPath, FileMode.Create), Encoding.UTF7)
             bw.Write(Header)
             bw.Write("Hersteller") : bw.Write("Typ 1") : bw.Write("42") : bw.Write("01.03.2024")
@@ -92,7 +92,7 @@ Public Module PlftdaFiles
             Next
             bw.Write(PlotPoint)
             For i As Integer = 0 To 3 * Points.Length - 1
-                bw.Write(Scale)
+                bw.Write(If(bStillPlotPoint AndAlso i \ 3 = 1, 0.0, Scale))
             Next
             If bGroups Then
                 bw.Write(CByte(1))

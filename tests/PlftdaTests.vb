@@ -61,6 +61,12 @@ Public Class PlftdaTests
         Dim ax As Object = Vibration().ChartVibration.ChartAreas(0).AxisX
         Assert.Equal(0.005, ax.Maximum, 6)
         Assert.Equal(0.001, ax.Interval, 6)
+        ' A plot point that never moves still gets a Y axis around 0.
+        Dim s As String = Path.Combine(App.TempDir(), "still.plftda")
+        PlftdaFiles.Write(s, True, True)
+        App.Open(s)
+        Dim ay As Object = Vibration().ChartVibration.ChartAreas(0).AxisY
+        Assert.True(ay.Minimum < 0 AndAlso ay.Maximum > 0 AndAlso ay.Interval > 0)
     End Sub
 
     <Fact>
