@@ -427,9 +427,9 @@ Partial Public Class Form1
                         plfsrf_VBOVertexData(akt_posj).x = xe3
                         plfsrf_VBOVertexData(akt_posj).y = ye3
                         plfsrf_VBOVertexData(akt_posj).z = ze3
-                        plfsrf_VBOVertexData(akt_posj).col_r = col_rb
-                        plfsrf_VBOVertexData(akt_posj).col_g = col_rb
-                        plfsrf_VBOVertexData(akt_posj).col_b = col_rb
+                        plfsrf_VBOVertexData(akt_posj).col_r = col_b
+                        plfsrf_VBOVertexData(akt_posj).col_g = col_b
+                        plfsrf_VBOVertexData(akt_posj).col_b = col_b
                         plfsrf_Normals(akt_posj).nx = u4
                         plfsrf_Normals(akt_posj).ny = v4
                         plfsrf_Normals(akt_posj).nz = w4
@@ -438,9 +438,9 @@ Partial Public Class Form1
                         plfsrf_VBOVertexData(akt_posj).x = xe4
                         plfsrf_VBOVertexData(akt_posj).y = ye4
                         plfsrf_VBOVertexData(akt_posj).z = ze4
-                        plfsrf_VBOVertexData(akt_posj).col_r = col_b
-                        plfsrf_VBOVertexData(akt_posj).col_g = col_b
-                        plfsrf_VBOVertexData(akt_posj).col_b = col_b
+                        plfsrf_VBOVertexData(akt_posj).col_r = col_rb
+                        plfsrf_VBOVertexData(akt_posj).col_g = col_rb
+                        plfsrf_VBOVertexData(akt_posj).col_b = col_rb
                         plfsrf_Normals(akt_posj).nx = u4
                         plfsrf_Normals(akt_posj).ny = v4
                         plfsrf_Normals(akt_posj).nz = w4
@@ -548,9 +548,9 @@ Partial Public Class Form1
                 myaVertex.x = xe3
                 myaVertex.y = ye3
                 myaVertex.z = ze3
-                myaVertex.col_r = col_rb
-                myaVertex.col_g = col_rb
-                myaVertex.col_b = col_rb
+                myaVertex.col_r = col_b
+                myaVertex.col_g = col_b
+                myaVertex.col_b = col_b
                 plfsrf_VBOVertexData(akt_posj) = myaVertex
                 plfsrf_Normals(akt_posj) = nex
 
@@ -559,9 +559,9 @@ Partial Public Class Form1
                 myaVertex.x = xe4
                 myaVertex.y = ye4
                 myaVertex.z = ze4
-                myaVertex.col_r = col_b
-                myaVertex.col_g = col_b
-                myaVertex.col_b = col_b
+                myaVertex.col_r = col_rb
+                myaVertex.col_g = col_rb
+                myaVertex.col_b = col_rb
                 plfsrf_VBOVertexData(akt_posj) = myaVertex
                 plfsrf_Normals(akt_posj) = nex
 
@@ -785,12 +785,12 @@ Partial Public Class Form1
                 xe1 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 2).x
                 ye1 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 2).y
                 ze1 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 2).z
-                col_r = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 3).col_r
+                col_r = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 2).col_r
 
                 xe2 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 3).x
                 ye2 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 3).y
                 ze2 = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 3).z
-                col_g = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 2).col_r
+                col_g = plfsrf_VBOVertexData((k_plf + akt_pos) * 4 + 3).col_r
 
 
                 xe3 = xe2 : ye3 = ye2

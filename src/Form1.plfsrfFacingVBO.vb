@@ -338,9 +338,9 @@ Partial Public Class Form1
 				plfsrf_VBOVertexData(K2).y = y2
 				plfsrf_VBOVertexData(K2).z = z2
 
-				plfsrf_VBOVertexData(K2).col_r = col_index4			'12
-				plfsrf_VBOVertexData(K2).col_g = col_index4			'12
-				plfsrf_VBOVertexData(K2).col_b = col_index4			'12
+				plfsrf_VBOVertexData(K2).col_r = col_index3			'12
+				plfsrf_VBOVertexData(K2).col_g = col_index3			'12
+				plfsrf_VBOVertexData(K2).col_b = col_index3			'12
 				plfsrf_Normals(K2).nx = _avgNormalX
 				plfsrf_Normals(K2).ny = _avgNormalY
 				plfsrf_Normals(K2).nz = _avgNormalZ
@@ -351,9 +351,9 @@ Partial Public Class Form1
 				plfsrf_VBOVertexData(K2).y = y3
 				plfsrf_VBOVertexData(K2).z = z3
 
-				plfsrf_VBOVertexData(K2).col_r = col_index3			'10
-				plfsrf_VBOVertexData(K2).col_g = col_index3			'10
-				plfsrf_VBOVertexData(K2).col_b = col_index3			'10
+				plfsrf_VBOVertexData(K2).col_r = col_index4			'10
+				plfsrf_VBOVertexData(K2).col_g = col_index4			'10
+				plfsrf_VBOVertexData(K2).col_b = col_index4			'10
 				plfsrf_Normals(K2).nx = _avgNormalX
 				plfsrf_Normals(K2).ny = _avgNormalY
 				plfsrf_Normals(K2).nz = _avgNormalZ
@@ -465,9 +465,9 @@ Partial Public Class Form1
 				vertex.y = y2
 				vertex.z = z2
 
-				vertex.col_r = col_index4			'12
-				vertex.col_g = col_index4			'12
-				vertex.col_b = col_index4			'12
+				vertex.col_r = col_index3			'12
+				vertex.col_g = col_index3			'12
+				vertex.col_b = col_index3			'12
 				plfsrf_VBOVertexData(K2) = vertex
 				plfsrf_Normals(K2) = normal
 
@@ -477,9 +477,9 @@ Partial Public Class Form1
 				vertex.y = y3
 				vertex.z = z3
 
-				vertex.col_r = col_index3			'10
-				vertex.col_g = col_index3			'10
-				vertex.col_b = col_index3			'10
+				vertex.col_r = col_index4			'10
+				vertex.col_g = col_index4			'10
+				vertex.col_b = col_index4			'10
 
 				plfsrf_VBOVertexData(K2) = vertex
 				plfsrf_Normals(K2) = normal
@@ -759,20 +759,17 @@ Partial Public Class Form1
 		For i = 0 To iAnzahlTH - iOhneWand
 
 			K2 = (k * 4)
-			' Colours are taken crosswise. The surface loop gave vertex 2 the colour of grid point
-			' (i + 1, js) and vertex 3 that of (i + 1, js + 1), the reverse of their positions, so
-			' swapping here gives each wall vertex the colour of its own point. The vertex order
-			' is also reversed against the inner wall, which turns the cross-product normal to the
-			' other side.
+			' Each wall vertex takes the colour of its own point. The vertex order is reversed
+			' against the inner wall, which turns the cross-product normal to the other side.
 			x0 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 2).x			'VBO Vertexdaten
 			y0 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 2).y
 			z0 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 2).z
-			col_index = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 3).col_r
+			col_index = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 2).col_r
 
 			x1 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 3).x
 			y1 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 3).y
 			z1 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 3).z
-			col_index2 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 2).col_r
+			col_index2 = plfsrf_VBOVertexData((i + iEndeMitteOffset) * 4 + 3).col_r
 
 			x2 = x1
 			y2 = y1

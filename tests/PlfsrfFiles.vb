@@ -65,9 +65,10 @@ Public Module PlfsrfFiles
         End Using
     End Sub
 
-    Public Sub WriteFacing(sFile As String)
+    Public Sub WriteFacing(sFile As String, Optional bForces As Boolean = False)
         Using bw As New BinaryWriter(File.Create(sFile))
-            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.1.0", FaceR, Angles(), New Single(FaceR.Length - 1) {}, AddressOf FaceHeight, Nothing)
+            WriteSurface(bw, "renlania GmbH plfsrf V2013.3.1.2.1." & If(bForces, "2", "0"), FaceR, Angles(), New Single(FaceR.Length - 1) {}, AddressOf FaceHeight, Nothing)
+            If bForces Then WriteFrames(bw, TurnAngles, 1000)
         End Using
     End Sub
 
@@ -90,9 +91,9 @@ Public Module PlfsrfFiles
     ''' <summary>
     ''' Three frames 0.1 s apart. The tool has one edge of three points. In frame f the nominal tool
     ''' sits at x = 10 (f + 1), the actual one 0.002 lower in y, and the frame cuts row f + 1 with
-    ''' one run of nY heights (x, -1, y, -nY advances the first index).
+    ''' one run of nY heights (x, -1, y, -nY advances the first index), rising by iSlope from one angle to the next.
     ''' </summary>
-    Private Sub WriteFrames(bw As BinaryWriter, nY As Integer)
+    Private Sub WriteFrames(bw As BinaryWriter, nY As Integer, Optional iSlope As Integer = 0)
         bw.Write(Frames)
         bw.Write(CShort(1))
         bw.Write(CShort(3))
@@ -114,7 +115,7 @@ Public Module PlfsrfFiles
             bw.Write(4 + nY)
             bw.Write(CShort(0)) : bw.Write(CShort(-1)) : bw.Write(CShort(f + 1)) : bw.Write(CShort(-nY))
             For j = 0 To nY - 1
-                bw.Write(CShort(Cut(f) - 32768))
+                bw.Write(CShort(Cut(f) + iSlope * j - 32768))
             Next
         Next
     End Sub

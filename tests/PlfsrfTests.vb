@@ -92,8 +92,16 @@ Public Class PlfsrfTests
         Assert.Equal(3 * 12, f.plfsrf_iQuadsWithoutWalls)
         Assert.Equal(80.0, f.plfsrf_Aussendurchmesser)
         Assert.Equal(0.0F, f.plfsrf_VBOScale1(2))
+        ' Each corner is shaded by its own height: quad 0's outer corners lie at grid points (1, 1) and (1, 0).
+        Dim c = Function(i As Integer, j As Integer) f.plfsrf_Colors_R(CInt(PlfsrfFiles.FaceHeight(i, j) * 255.0 / 65536))
+        Assert.Equal({c(1, 1), c(1, 0)}, {f.plfsrf_VBOVertexData(2).col_r, f.plfsrf_VBOVertexData(3).col_r})
         Panel.CB_Schnitt2.PerformClick()
         Assert.Equal(3 * 7, f.plfsrf_iQuadsWithoutWalls)
+        ' So is a quad that frame 0 re-shades: row 1 is cut to Cut(0) + 1000 j.
+        f = OpenFile(Sub(s) PlfsrfFiles.WriteFacing(s, True))
+        f.VP.ToolBar.Buttons(4).PerformClick()
+        c = Function(i As Integer, j As Integer) f.plfsrf_Colors_R(CInt((PlfsrfFiles.Cut(0) + 1000 * j) * 255.0 / 65536))
+        Assert.Equal({c(1, 1), c(1, 0)}, {f.plfsrf_VBOVertexData(2).col_r, f.plfsrf_VBOVertexData(3).col_r})
     End Sub
 
     <Fact>
