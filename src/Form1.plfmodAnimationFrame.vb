@@ -623,7 +623,7 @@ Partial Public Class Form1
                                 mesh.EdgeStyle = devDept.Eyeshot.Entities.Mesh.edgeStyleType.None
                                 mesh.LightWeight = True
                                 mesh.NormalAveragingMode = devDept.Eyeshot.Entities.Mesh.normalAveragingType.Averaged
-                                mesh.ColorMethod = colorMethodType.byLayer
+                                mesh.ColorMethod = colorMethodType.byEntity
 
                                 mesh.Visible = True
                                 meshesToAdd.Add(mesh)

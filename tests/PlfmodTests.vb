@@ -97,6 +97,8 @@ Public Class PlfmodTests
         f.plfmod_AccurateTransparency()
         Assert.Equal(19, f.VP.Entities.Count)
         Near(Node(4, 1, 0, 2, 0), f.VP.Entities(17).Vertices(4))
+        ' Each face is drawn in its own semi-transparent part colour.
+        Assert.Equal(devDept.Eyeshot.Entities.colorMethodType.byEntity, f.VP.Entities(17).ColorMethod)
         f.TSM_plfmod_Faces.PerformClick()
         Assert.False(f.plfmod_bShowFaces)
         Assert.Equal(17, f.VP.Entities.Count)
