@@ -100,8 +100,8 @@ Public Class PlfsrfTests
         ' So is a quad that frame 0 re-shades: row 1 is cut to Cut(0) + 1000 j.
         f = OpenFile(Sub(s) PlfsrfFiles.WriteFacing(s, True))
         f.VP.ToolBar.Buttons(4).PerformClick()
-        c = Function(i As Integer, j As Integer) f.plfsrf_Colors_R(CInt((PlfsrfFiles.Cut(0) + 1000 * j) * 255.0 / 65536))
-        Assert.Equal({c(1, 1), c(1, 0)}, {f.plfsrf_VBOVertexData(2).col_r, f.plfsrf_VBOVertexData(3).col_r})
+        Dim cut = Function(j As Integer) f.plfsrf_Colors_R(CInt((PlfsrfFiles.Cut(0) + 1000 * j) * 255.0 / 65536))
+        Assert.Equal({cut(1), cut(0)}, {f.plfsrf_VBOVertexData(2).col_r, f.plfsrf_VBOVertexData(3).col_r})
     End Sub
 
     <Fact>

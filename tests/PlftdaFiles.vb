@@ -92,7 +92,7 @@ Public Module PlftdaFiles
             Next
             bw.Write(PlotPoint)
             For i As Integer = 0 To 3 * Points.Length - 1
-                bw.Write(If(bStillPlotPoint AndAlso i \ 3 = 1, 0.0, Scale))
+                bw.Write(If(bStillPlotPoint AndAlso Points(i \ 3) = PlotPoint, 0.0, Scale))
             Next
             If bGroups Then
                 bw.Write(CByte(1))
